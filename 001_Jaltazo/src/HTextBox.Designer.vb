@@ -1,0 +1,21 @@
+Option Strict On
+
+Partial Class HTextBox
+    Inherits System.Windows.Forms.TextBox
+
+    Private components As System.ComponentModel.IContainer
+
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container
+    End Sub
+
+End Class

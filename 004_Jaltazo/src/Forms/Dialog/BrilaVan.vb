@@ -1,0 +1,589 @@
+Imports Jaltazo.Forms.Dialog
+
+Namespace Forms.Dialog
+''' <summary>
+''' Static wrappers around message boxes and common dialogs. Question boxes default to the title
+''' "確認", and error boxes use "エラー".
+''' </summary>
+Public Class HDialog
+
+    <System.ComponentModel.Description("メッセージ表示 OKボタン")> Public Shared Function MessageOK(ByVal Message As String, Optional ByVal Title As String = "") As DialogResult
+        Return MessageBox.Show(Message, Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
+    End Function
+    Public Shared Function MessageOKCancel(ByVal message As String, _
+    Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Question, _
+    Optional ByVal title As String = "確認") As DialogResult
+        Return MessageBox.Show(message, title, MessageBoxButtons.OKCancel, icon)
+    End Function
+
+    Public Shared Function MessageYesNo(ByVal message As String, _
+Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Question, _
+Optional ByVal title As String = "確認") As DialogResult
+
+        Return MessageBox.Show(message, title, MessageBoxButtons.YesNo, icon)
+    End Function
+
+    Public Shared Function MessageYesNoCancel(ByVal message As String, _
+Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Question, _
+Optional ByVal title As String = "確認") As DialogResult
+
+        Return MessageBox.Show(message, title, MessageBoxButtons.YesNoCancel, icon)
+    End Function
+
+    Public Shared Function MessageError(ByVal Message As String) As DialogResult
+        Return MessageBox.Show(Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Function
+
+    ''' <summary>
+    ''' Shows the exception in a dialog, then appends one line to error.log. Any failure inside is
+    ''' swallowed; the result is then DialogResult.None unless the dialog had already returned.
+    ''' </summary>
+    Public Shared Function MessageError(ByVal ex As Exception _
+    ) As DialogResult
+        Dim errmsg As String = ""
+        Dim logmsg As String = ""
+        Try
+            ' An exception that was never thrown has no stack trace; Replace then fails, and
+            ' nothing is shown or logged.
+            Dim err As String = ex.StackTrace
+            Dim err_cr As String = ""
+            ' Paths under this fixed prefix show as "Root\". err_cr then puts each such frame on
+            ' its own indented line for the dialog, while the log keeps the unsplit trace.
+            ' Example: "at A() in Root\x.vb" becomes "at A()", a line break, then "   in
+            ' Root\x.vb".
+            err = err.Replace("E:\作成中\", "Root\")
+            err_cr = err.Replace("in Root\", vbCrLf & "   in Root\")
+            errmsg = errmsg & ex.Message & vbCrLf
+            errmsg = errmsg & vbCrLf
+            errmsg = errmsg & "場所:" & ex.Source & vbCrLf
+            errmsg = errmsg & "詳細:" & vbCrLf & err_cr & vbCrLf
+            ' Log fields are time, message, product, version, exe file name, source and trace. All
+            ' but the time are wrapped in double quotes, and the line ends with a comma.
+            logmsg = logmsg & Now & ","
+            logmsg = logmsg & """" & ex.Message & ""","
+            logmsg = logmsg & """" & Application.ProductName & ""","
+            logmsg = logmsg & """" & Application.ProductVersion & ""","
+            logmsg = logmsg & """" & System.IO.Path.GetFileName(Application.ExecutablePath) & ""","
+            logmsg = logmsg & """" & ex.Source & ""","
+            logmsg = logmsg & """" & err & ""","
+
+            ' The dialog is shown before the log is written, so the line is appended only after
+            ' the user closes it.
+            MessageError = MessageBox.Show(errmsg, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+
+            ' The relative name resolves against the current directory; the file is opened for
+            ' append in Shift_JIS.
+            Dim sw As New System.IO.StreamWriter("error.log", True, System.Text.Encoding.GetEncoding("Shift_JIS"))
+            sw.WriteLine(logmsg)
+            sw.Close()
+        Catch ex2 As Exception
+        End Try
+    End Function
+
+    Public Shared Function OpenFile(ByVal FileName As String, ByVal InitDir As String, ByVal Ext As String, _
+Optional ByVal FilterTxt As String = "", _
+Optional ByVal Title As String = "") As String
+        Dim FileOpen As New OpenFileDialog
+        FileOpen.InitialDirectory = InitDir
+        ' Example: Ext "CSV" with FilterTxt "カンマ区切りテキスト" gives
+        ' "カンマ区切りテキストファイル(*.CSV)|*.CSV|すべてのファイル(*.*)|*.*". Without FilterTxt the label starts with
+        ' Ext itself.
+        If FilterTxt = "" Then
+            FileOpen.Filter = Ext & "ファイル(*." & Ext & ")|*." & Ext & "|すべてのファイル(*.*)|*.*"
+        Else
+            FileOpen.Filter = FilterTxt & "ファイル(*." & Ext & ")|*." & Ext & "|すべてのファイル(*.*)|*.*"
+        End If
+        FileOpen.FilterIndex = 0
+        If Title <> "" Then FileOpen.Title = Title
+        ' Puts the current directory back after the dialog closes. Relative paths such as
+        ' "error.log" and "HExcel.xml" resolve against it.
+        FileOpen.RestoreDirectory = True
+
+        If FileOpen.ShowDialog() = DialogResult.OK Then
+            Return FileOpen.FileName
+        Else
+            ' A cancelled dialog returns "", so callers test for the empty string.
+            Return ""
+        End If
+    End Function
+
+    Public Shared Function OpenFileMDB() As String
+        Return OpenFile("", Application.StartupPath, "MDB", "MDB", "")
+    End Function
+    Public Shared Function OpenFileCSV() As String
+        Return OpenFile("", Application.StartupPath, "CSV", "カンマ区切りテキスト", "")
+    End Function
+    Public Shared Function OpenFileTxt() As String
+        Return OpenFile("", Application.StartupPath, "Txt", "テキスト", "")
+    End Function
+
+    Public Shared Function SaveFile(ByVal FileName As String, ByVal InitDir As String, ByVal Ext As String, _
+        Optional ByVal FilterTxt As String = "", _
+        Optional ByVal Title As String = "") As String
+        Dim FileSave As New SaveFileDialog
+        FileSave.FileName = FileName
+        FileSave.InitialDirectory = InitDir
+        If FilterTxt = "" Then
+            FileSave.Filter = Ext & "ファイル(*." & Ext & ")|*." & Ext & "|すべてのファイル(*.*)|*.*"
+        Else
+            FileSave.Filter = FilterTxt & "ファイル(*." & Ext & ")|*." & Ext & "|すべてのファイル(*.*)|*.*"
+        End If
+        FileSave.FilterIndex = 0
+        If Title <> "" Then FileSave.Title = Title
+        FileSave.RestoreDirectory = True
+
+        If FileSave.ShowDialog() = DialogResult.OK Then
+            Return FileSave.FileName
+        Else
+            Return ""
+        End If
+    End Function
+
+    Public Shared Function SaveFileMDB() As String
+        Return SaveFile("", Application.StartupPath, "MDB", "MDB", "")
+    End Function
+    Public Shared Function SaveFileCSV() As String
+        Return SaveFile("", Application.StartupPath, "CSV", "カンマ区切りテキスト", "")
+    End Function
+    Public Shared Function SaveFileTxt() As String
+        Return SaveFile("", Application.StartupPath, "TXT", "テキスト", "")
+    End Function
+
+    Public Shared Function FolderBrowserDialog(ByVal InitDir As String, _
+        Optional ByVal title As String = "") As String
+        Dim FolderBrowser As New System.Windows.Forms.FolderBrowserDialog
+        If title <> "" Then
+            FolderBrowser.Description = title
+        End If
+        FolderBrowser.RootFolder = System.Environment.SpecialFolder.Desktop
+        FolderBrowser.SelectedPath = InitDir
+
+        ' On cancel the result is left unset and Nothing is returned, unlike the empty string from
+        ' OpenFile and SaveFile.
+        If FolderBrowser.ShowDialog() = DialogResult.OK Then
+            FolderBrowserDialog = FolderBrowser.SelectedPath
+        End If
+    End Function
+
+    ''' <summary>
+    ''' SelectColor changes only when the user presses OK; the returned result tells the caller
+    ''' which happened.
+    ''' </summary>
+    Public Shared Function ColorDialog(ByRef SelectColor As Color) As DialogResult
+        Dim dialog As New System.Windows.Forms.ColorDialog()
+        dialog.Color = SelectColor
+        dialog.AllowFullOpen = True
+        dialog.SolidColorOnly = False
+        Dim result As DialogResult = dialog.ShowDialog()
+        If result = DialogResult.OK Then
+            SelectColor = dialog.Color
+        End If
+        Return result
+    End Function
+End Class
+End Namespace
+
+Namespace Drawing
+Public Class HDrawing
+    ''' <summary>
+    ''' The rectangle path has four points, so the four colours land on its corners and blend
+    ''' towards centerColor at the centre.
+    ''' </summary>
+    Public Shared Function FillRectanglePathGradient(ByVal e As Graphics, ByVal rc As Rectangle, _
+        ByVal centerColor As Color, _
+        ByVal Color1 As Color, ByVal Color2 As Color, ByVal Color3 As Color, ByVal Color4 As Color) As Integer
+
+        Dim path As System.Drawing.Drawing2D.GraphicsPath = New System.Drawing.Drawing2D.GraphicsPath()
+        path.AddRectangle(rc)
+        Dim pathGradientBrush As System.Drawing.Drawing2D.PathGradientBrush = _
+            New System.Drawing.Drawing2D.PathGradientBrush(path)
+        pathGradientBrush.CenterColor = centerColor
+        Dim colors As System.Drawing.Color() = {Color1, Color2, Color3, Color4}
+        ' 左上、右上、右下、左下の色 （それぞれ、中心色と隣接するようにする）
+        pathGradientBrush.SurroundColors = colors
+        '四角形の描画
+        e.FillRectangle(pathGradientBrush, rc)
+        pathGradientBrush.Dispose()
+    End Function
+
+    ''' <summary>
+    ''' obj is late-bound and must expose CreateGraphics, e.g. a Control. The whole visible area is
+    ''' filled once, and a later repaint of the control draws over it.
+    ''' </summary>
+    Public Shared Function FillRectangleLinearGradient(ByVal obj As Object, ByVal fromColor As Color, ByVal toColor As Color _
+  , ByVal mode As System.Drawing.Drawing2D.LinearGradientMode) As Integer
+        Dim g As Graphics = obj.CreateGraphics()
+        Dim lgBrush As New System.Drawing.Drawing2D.LinearGradientBrush(g.VisibleClipBounds, fromColor, toColor, mode)
+        g.FillRectangle(lgBrush, g.VisibleClipBounds)
+        lgBrush.Dispose()
+        g.Dispose()
+    End Function
+
+End Class
+End Namespace
+
+Namespace Data
+Public Class HXlsWriter
+
+End Class
+
+Public Class HXlsReader
+    Private XlsFileName As String
+    Private ParamExcel As New Parameter.HExcel
+    Private cn As New System.Data.OleDb.OleDbConnection
+
+    ''' <summary>
+    ''' Provider and extended properties come from HExcel.xml. Any error here is shown and the
+    ''' connection stays closed, so later reads fail.
+    ''' </summary>
+    Public Sub New(ByVal FileName As String, Optional ByVal Header As Boolean = True)
+        Try
+            HSerialize.Deserialize(ParamExcel, "HExcel.xml")
+            XlsFileName = FileName
+
+            Dim constr As String
+            ' False adds HDR=NO, so the first sheet row is read as data rather than as column
+            ' names.
+            If Header = True Then
+                constr = "Provider=" & ParamExcel.Provider & ";Data Source=" & XlsFileName _
+    & ";Extended Properties=" & ParamExcel.ExtendedProperties & ";"
+            Else
+                constr = "Provider=" & ParamExcel.Provider & ";Data Source=" & XlsFileName _
+    & ";Extended Properties=" & ParamExcel.ExtendedProperties & ";HDR=NO;"
+            End If
+            cn.ConnectionString = constr
+            cn.Open()
+        Catch ex As Exception
+            HDialog.MessageError(ex)
+        End Try
+    End Sub
+
+    '全部　+　シート名
+    Public Function ReadAll(ByRef TableName As DataTable, ByVal SheetName As String) As Integer
+        ' A worksheet is addressed as its name plus "$", e.g. "Sheet1" gives [Sheet1$]. Rows are
+        ' added to whatever TableName already holds.
+        Dim cmdSelect As New System.Data.OleDb.OleDbCommand("SELECT * FROM [" & SheetName & "$]", cn)
+        Dim adapter As New System.Data.OleDb.OleDbDataAdapter
+        adapter.SelectCommand = cmdSelect
+        adapter.Fill(TableName)
+    End Function
+    '全部　+　シート名 + 範囲
+    Public Function ReadAll(ByRef TableName As DataTable, ByVal SheetName As String, ByVal CellFrom As String, ByVal CellTo As String) As Integer
+        ' Example: "Sheet1", "A1", "C10" gives [Sheet1$A1:C10].
+        Dim cmdSelect As New System.Data.OleDb.OleDbCommand("SELECT * FROM [" & SheetName & "$" & CellFrom & ":" & CellTo & "]", cn)
+        Dim adapter As New System.Data.OleDb.OleDbDataAdapter
+        adapter.SelectCommand = cmdSelect
+        adapter.Fill(TableName)
+    End Function
+    '全部　+　範囲名
+    Public Function ReadAllByRange(ByRef TableName As DataTable, ByVal RangeName As String) As Integer
+        ' A workbook range name is used as the table name without brackets or "$".
+        Dim cmdSelect As New System.Data.OleDb.OleDbCommand("SELECT * FROM " & RangeName, cn)
+        Dim adapter As New System.Data.OleDb.OleDbDataAdapter
+        adapter.SelectCommand = cmdSelect
+        adapter.Fill(TableName)
+    End Function
+
+    ''' <summary>
+    ''' Saves the parameters back to HExcel.xml on every close, rewriting that file.
+    ''' </summary>
+    Public Function Close()
+        Try
+            cn.Close()
+            Call HSerialize.Serialize(ParamExcel, "HExcel.xml")
+        Catch ex As Exception
+            HDialog.MessageError(ex)
+        End Try
+    End Function
+
+End Class
+
+Public Class HSql
+    Private Const SQL_CONNECTIONSTRING1 As String = "integrated security=SSPI;data source="
+    Private Const SQL_CONNECTIONSTRING2 As String = ";persist security info=False;Pooling=false;initial catalog="
+    Private Const SQL_CONNECTIONSTRING1_SQL As String = "integrated security=false;data source="
+
+    Public Shared Function CreateConnectionString(ByVal ServerName As String, _
+    ByVal DatabaseName As String, Optional ByRef cn As SqlClient.SqlConnection = Nothing) As String
+        ' Example: "SRV", "Sales" gives "integrated security=SSPI;data source=SRV;persist security
+        ' info=False;Pooling=false;initial catalog=Sales". Pooling=false makes every Open a new
+        ' physical connection.
+        CreateConnectionString = SQL_CONNECTIONSTRING1 & ServerName & SQL_CONNECTIONSTRING2 & DatabaseName
+
+        ' When a connection is passed, its string is set too, so it must not be open at that
+        ' point.
+        If Not IsNothing(cn) Then
+            cn.ConnectionString = CreateConnectionString
+        End If
+    End Function
+
+    Public Shared Function CreateConnectionString(ByVal param As Jaltazo.Parameter.HDatabase) As String
+        Dim connstr As String
+        ' LoginMode 1 uses Windows authentication. Any other value sends UserID and Password as a
+        ' SQL Server login.
+        If param.LoginMode = 1 Then
+            connstr = SQL_CONNECTIONSTRING1 & param.InstanceName & SQL_CONNECTIONSTRING2 & param.DatabaseName
+        Else
+            connstr = SQL_CONNECTIONSTRING1_SQL & param.InstanceName & SQL_CONNECTIONSTRING2 & param.DatabaseName & ";"
+            connstr = connstr & "Password=" & param.Password & ";User ID=" & param.UserID
+        End If
+        CreateConnectionString = connstr
+    End Function
+
+    ''' <summary>
+    ''' cn must already be open. Failures are shown and reported as False.
+    ''' </summary>
+    Public Shared Function CreateDatabase(ByVal cn As SqlClient.SqlConnection, ByVal databasename As String) As Boolean
+        Try
+            Dim cmdd As New SqlClient.SqlCommand()
+            cmdd.CommandText = "CREATE DATABASE " & QuoteName(databasename)
+            cmdd.Connection = cn
+            cmdd.ExecuteNonQuery()
+            Return True
+        Catch ex As Exception
+            HDialog.MessageError(ex)
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function DeleteDatabase(ByVal cn As SqlClient.SqlConnection, ByVal databasename As String) As Boolean
+        Try
+            Dim cmdd As New SqlClient.SqlCommand()
+            ' SQL Server refuses to drop a database that is in use, including the one cn is
+            ' connected to.
+            cmdd.CommandText = "DROP DATABASE " & QuoteName(databasename)
+            cmdd.Connection = cn
+            cmdd.ExecuteNonQuery()
+            Return True
+        Catch ex As Exception
+            HDialog.MessageError(ex)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' With overwrite the old view is dropped before the new one is created, so a failing CREATE
+    ''' leaves no view at all. errmsg governs only the messages here; ExecuteCommand and DeleteView
+    ''' still show their own error dialog.
+    ''' </summary>
+    Public Shared Function CreateView(ByVal cn As SqlClient.SqlConnection, ByVal viewname As String, _
+            ByVal command As String, Optional ByVal overwrite As Boolean = True, _
+            Optional ByVal errmsg As Boolean = False _
+    ) As Boolean
+        If ExistView(cn, viewname) Then
+            If overwrite Then
+                If Not DeleteView(cn, viewname) Then
+                    If errmsg Then HDialog.MessageOK(viewname & "を作成できませんでした。")
+                    Return False
+                End If
+            Else
+                If errmsg Then
+                    HDialog.MessageOK(viewname & "は既に存在します。")
+                    Return False
+                Else
+                    Return False
+                End If
+            End If
+        End If
+        Try
+            Dim cmdd As String = "CREATE VIEW " & QuoteName(viewname) & " AS " & command
+            Return ExecuteCommand(cmdd, cn)
+        Catch ex As Exception
+            If errmsg Then
+                HDialog.MessageError(ex)
+                Return False
+            Else
+                Return False
+            End If
+        End Try
+    End Function
+
+    Public Shared Function DeleteTable(ByVal cn As SqlClient.SqlConnection, ByVal tablename As String) As Boolean
+        Try
+            ' A missing table counts as success, so the call can be repeated.
+            If Not ExistTable(cn, tablename) Then Return True
+            Dim cmdd As New SqlClient.SqlCommand()
+            cmdd.CommandText = "DROP TABLE " & QuoteName(tablename)
+            cmdd.Connection = cn
+            cmdd.ExecuteNonQuery()
+            Return True
+        Catch ex As Exception
+            HDialog.MessageError(ex)
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function DeleteView(ByVal cn As SqlClient.SqlConnection, ByVal viewname As String) As Boolean
+        Try
+            If Not ExistView(cn, viewname) Then Return True
+
+            Dim cmdd As New SqlClient.SqlCommand()
+            cmdd.CommandText = "DROP VIEW " & QuoteName(viewname)
+            cmdd.Connection = cn
+            cmdd.ExecuteNonQuery()
+            Return True
+        Catch ex As Exception
+            HDialog.MessageError(ex)
+            Return False
+        End Try
+    End Function
+
+    Private Shared Function QuoteName(ByVal name As String) As String
+        ' Trims, then doubles every "]" as T-SQL QUOTENAME does: " a]b " gives "[a]]b]".
+        Return "[" & Trim(name).Replace("]", "]]") & "]"
+    End Function
+
+    Public Shared Function ExistDatabase(ByVal cn As SqlClient.SqlConnection, ByVal dbname As String) As Boolean
+        Dim flag As Boolean = False
+        Return flag
+    End Function
+
+    Public Shared Function ExistTable(ByVal cn As SqlClient.SqlConnection, ByVal tablename As String) As Boolean
+        Dim flag As Boolean = False
+        Dim ds As New DataSet
+
+        ' Every user table name is fetched and compared in code after trimming both sides, so a
+        ' table of that name in any schema matches. A query failure goes to the caller.
+        Dim cmdd As New SqlClient.SqlDataAdapter("SELECT * FROM sysobjects WHERE type = 'U'", cn)
+        cmdd.Fill(ds, "sysobjects")
+        If ds.Tables("sysobjects").Rows.Count > 0 Then
+            For i As Integer = 0 To ds.Tables("sysobjects").Rows.Count - 1
+                If Trim(ds.Tables("sysobjects").Rows(i).Item("name")) = Trim(tablename) Then
+                    flag = True
+                    Exit For
+                End If
+            Next
+        End If
+        Return flag
+    End Function
+
+    Public Shared Function ExistView(ByVal cn As SqlClient.SqlConnection, ByVal viewname As String) As Boolean
+        Dim flag As Boolean = False
+        Dim ds As New DataSet
+
+        ' Same as ExistTable, but for views (type 'V').
+        Dim cmdd As New SqlClient.SqlDataAdapter("SELECT * FROM sysobjects WHERE type = 'V'", cn)
+        cmdd.Fill(ds, "sysobjects")
+        If ds.Tables("sysobjects").Rows.Count > 0 Then
+            For i As Integer = 0 To ds.Tables("sysobjects").Rows.Count - 1
+                If Trim(ds.Tables("sysobjects").Rows(i).Item("name")) = Trim(viewname) Then
+                    flag = True
+                    Exit For
+                End If
+            Next
+        End If
+        Return flag
+    End Function
+
+    Public Shared Function ReadTable(ByVal cn As SqlClient.SqlConnection, ByVal tablename As String, ByRef ds As DataSet) As Boolean
+        Try
+            Dim cmdd As New SqlClient.SqlDataAdapter("SELECT * FROM " & tablename, cn)
+            cmdd.Fill(ds, tablename)
+            Return True
+        Catch ex As Exception
+            HDialog.MessageError(ex)
+            Return False
+        End Try
+    End Function
+
+    '********************************************************
+    '機能        : Update,Create,Delete,Alter ステートメントを送る
+    '引数        : cmd = コマンド
+    '              cn = コネクション
+    '戻り値      : 成否
+    '********************************************************
+    Public Shared Function ExecuteCommand(ByVal cmd As String, ByVal cn As SqlClient.SqlConnection) As Boolean
+        Try
+            Dim cmdd As New SqlClient.SqlCommand(cmd, cn)
+            cmdd.ExecuteNonQuery()
+            Return True
+        Catch ex As Exception
+            HDialog.MessageError(ex)
+            Return False
+        End Try
+    End Function
+
+
+End Class
+
+Public Class HDb
+    Public Shared Function dbStr(ByVal obj As Object, Optional ByVal defvalue As String = "") As String
+        If Not IsDBNull(obj) Then
+            ' RTrim drops the trailing spaces that fixed-width char columns are padded with.
+            Return RTrim(obj)
+        Else
+            Return defvalue
+        End If
+    End Function
+    Public Shared Function dbInt(ByVal obj As Object, Optional ByVal defvalue As Integer = 0) As Integer
+        If Not IsDBNull(obj) Then
+            ' CInt rounds halves to even (2.5 gives 2, 3.5 gives 4) and throws when the value is
+            ' outside the Integer range.
+            Return CInt(obj)
+        Else
+            Return defvalue
+        End If
+    End Function
+    Public Shared Function dbLng(ByVal obj As Object, Optional ByVal defvalue As Long = 0) As Long
+        If Not IsDBNull(obj) Then
+            Return CLng(obj)
+        Else
+            Return defvalue
+        End If
+    End Function
+    ''' <summary>
+    ''' Empty or whitespace-only text gives defvalue. Any other text must parse as a number, or CLng
+    ''' throws.
+    ''' </summary>
+    Public Shared Function strLng(ByVal obj As String, Optional ByVal defvalue As Long = 0) As Long
+        If Trim(obj) <> "" Then
+            Return CLng(obj)
+        Else
+            Return defvalue
+        End If
+    End Function
+    Public Shared Function dbDbl(ByVal obj As Object, Optional ByVal defvalue As Double = 0) As Double
+        If Not IsDBNull(obj) Then
+            Return CDbl(obj)
+        Else
+            Return defvalue
+        End If
+    End Function
+    Public Shared Function dbDec(ByVal obj As Object, Optional ByVal defvalue As Decimal = 0) As Decimal
+        If Not IsDBNull(obj) Then
+            Return CDec(obj)
+        Else
+            Return defvalue
+        End If
+    End Function
+    Public Shared Function dbBool(ByVal obj As Object, Optional ByVal defvalue As Boolean = False) As Boolean
+        If Not IsDBNull(obj) Then
+            Return CBool(obj)
+        Else
+            Return defvalue
+        End If
+    End Function
+    Public Shared Function dbDate(ByVal obj As Object) As Date
+        If Not IsDBNull(obj) Then
+            Return CDate(obj)
+        Else
+            ' Null becomes the current date and time, not a fixed value, so two calls can differ.
+            Return Now
+        End If
+    End Function
+    ''' <summary>
+    ''' Any true value maps to 1, e.g. -1 gives 1; null gives defvalue.
+    ''' </summary>
+    Public Shared Function dbBoolValue(ByVal obj As Object, Optional ByVal defvalue As Integer = 0) As Integer
+        If Not IsDBNull(obj) Then
+            If CBool(obj) Then
+                Return 1
+            Else
+                Return 0
+            End If
+        Else
+            Return defvalue
+        End If
+    End Function
+End Class
+End Namespace

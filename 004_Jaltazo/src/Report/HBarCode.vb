@@ -1,0 +1,2 @@
+Namespace Report
+End Namespace

@@ -1,0 +1,3 @@
+Namespace Report
+
+End Namespace

@@ -1,0 +1,14 @@
+''' <summary>
+''' Grid result view; GridView is public so callers can fill it.
+''' </summary>
+Public Class DisplayViewForm
+  Inherits Jaltazo.Forms.HFunctionForm
+  Public Sub New()
+    MyBase.New()
+
+    ' この呼び出しは Windows フォーム デザイナで必要です。
+    ' InitializeComponent() 呼び出しの下にある初期設定コードを加えてください。
+    InitializeComponent()
+  End Sub
+
+End Class

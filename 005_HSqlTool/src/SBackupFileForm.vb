@@ -1,0 +1,32 @@
+Public Class SBackupFileForm
+    Inherits Jaltazo.Forms.Dialog.HOptionDialog
+
+    Public BackupFile As String = ""
+
+    Private Sub SBackupFolderForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        txtBackupPath.Text = BackupFile
+    End Sub
+
+    Private Sub btnBackupPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBackupPath.Click
+
+        Dim path As String
+        Try
+            ' An empty or malformed path makes GetDirectoryName throw, so the browse silently does
+            ' nothing.
+            path = Jaltazo.Forms.Dialog.HDialog.SaveFile(txtBackupPath.Text, _
+                                    System.IO.Path.GetDirectoryName(txtBackupPath.Text), "LZH", "LZH", "")
+            ' An empty result keeps the current text.
+            If path <> "" Then
+                txtBackupPath.Text = path
+            End If
+        Catch ex As Exception
+            Exit Sub
+        End Try
+    End Sub
+
+    Private Sub SBackupFolderForm_SaveSetting(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SaveSetting
+        ' BackupFile keeps its preset value until SaveSetting fires.
+        BackupFile = txtBackupPath.Text()
+
+    End Sub
+End Class
