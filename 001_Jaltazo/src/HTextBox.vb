@@ -250,8 +250,8 @@ Public Class HTextBox
         If Me.MaxByteLength <> -1 Then
             ' Over-long text, whether typed or set in code, is cut to the byte limit rather than
             ' rejected. Setting Text here re-enters this handler.
-            If JaltazoCore.HString.LenB(Me.Text) > Me.MaxByteLength Then
-                Me.Text = JaltazoCore.HString.MidB(Me.Text, 1, Me.MaxByteLength)
+            If Jaltazo.HString.LenB(Me.Text) > Me.MaxByteLength Then
+                Me.Text = Jaltazo.HString.MidB(Me.Text, 1, Me.MaxByteLength)
                 Me.SelectionLength = 0
                 Me.SelectionStart = Me.MaxByteLength
             End If

@@ -189,7 +189,7 @@ Public Class HDataGridTextBoxColumn
             rectLayoutArea.Inflate(-_margin.X, -_margin.Y)
             g.DrawString(Data, TextBox.Font, bshForeColor, rectLayoutArea, sf)
         Catch ex As Exception
-            MessageError(ex)
+            Forms.Dialog.HDialog.MessageError(ex)
         End Try
     End Sub
     ''' <summary>
@@ -249,7 +249,7 @@ Public Class HDataGridTextBoxColumn
             End If
 
         Catch ex As Exception
-            MessageError(ex)
+            Forms.Dialog.HDialog.MessageError(ex)
         End Try
         Return result
     End Function

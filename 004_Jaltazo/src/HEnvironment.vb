@@ -28,6 +28,16 @@ Public Class HEnvironment
         ''' Workフォルダー
         ''' </summary>
         Work
+
+        ''' <summary>
+        ''' Exportフォルダー
+        ''' </summary>
+        ExportFolder
+
+        ''' <summary>
+        ''' マイドキュメント
+        ''' </summary>
+        PC_MyDocuments
     End Enum
 
 #End Region
@@ -76,6 +86,12 @@ Public Class HEnvironment
 
             Case FolderTypes.Work
                 folderPath = New Uri(projectPath, ".\Work")
+
+            Case FolderTypes.ExportFolder
+                folderPath = New Uri(projectPath, ".\Export")
+
+            Case FolderTypes.PC_MyDocuments
+                folderPath = New Uri(System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))
 
             Case Else
                 Return ""

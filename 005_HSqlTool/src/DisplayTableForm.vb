@@ -12,7 +12,7 @@ Imports Jaltazo.Forms
 Public Class DisplayTableForm
     Inherits HFunctionForm
 
-    Private Bar As HProgressBarForm
+    Private Bar As Jaltazo.Forms.Dialog.HProgressBarForm
     Private WithEvents Wt As HDBCsvWriter
 
     Private MsgProc As String = ""
@@ -105,7 +105,7 @@ Public Class DisplayTableForm
             If FileNmae = "" Then
                 Exit Sub
             End If
-            Bar = New HProgressBarForm
+            Bar = New Jaltazo.Forms.Dialog.HProgressBarForm
             Bar.Value = 0
             MsgProc = TableName + "保存中..."
             Bar.Show()

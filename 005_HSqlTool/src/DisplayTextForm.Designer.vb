@@ -39,7 +39,7 @@ Partial Class DisplayTextForm
       Me.DisplayTextBox.AutoWidth = False
       Me.DisplayTextBox.BackColor = System.Drawing.SystemColors.Window
       Me.DisplayTextBox.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
-      Me.DisplayTextBox.InputType = Jaltazo.HControls.InputTypes.Text
+      Me.DisplayTextBox.InputType = Jaltazo.HControls.InputTypes.NoControl
       Me.DisplayTextBox.Location = New System.Drawing.Point(12, 52)
       Me.DisplayTextBox.MaxByteLength = -1
       Me.DisplayTextBox.Multiline = True

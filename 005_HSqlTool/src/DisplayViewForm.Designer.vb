@@ -47,7 +47,7 @@ Partial Class DisplayViewForm
       Me.GridView.Name = "GridView"
       Me.GridView.SelectionBackColor = System.Drawing.Color.RoyalBlue
       Me.GridView.Size = New System.Drawing.Size(812, 468)
-      Me.GridView.TabDirection = Jaltazo.HDataGrid.TabDirections.Left
+      Me.GridView.TabDirection = Jaltazo.HDataGrid.TabDirections.Horizontal
       Me.GridView.TabIndex = 3
       '
       'DisplayViewForm

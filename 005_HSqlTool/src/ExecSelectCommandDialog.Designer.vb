@@ -54,7 +54,7 @@ Partial Class ExecSelectCommandDialog
       Me.txtInstanceName.AutoWidth = False
       Me.txtInstanceName.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
       Me.txtInstanceName.ImeMode = System.Windows.Forms.ImeMode.NoControl
-      Me.txtInstanceName.InputType = Jaltazo.HControls.InputTypes.Text
+      Me.txtInstanceName.InputType = Jaltazo.HControls.InputTypes.NoControl
       Me.txtInstanceName.Location = New System.Drawing.Point(76, 12)
       Me.txtInstanceName.MaxByteLength = -1
       Me.txtInstanceName.Name = "txtInstanceName"

@@ -57,7 +57,7 @@ Partial Class FilterValueDialog
         Me.txtFilterValue.AutoWidth = False
         Me.txtFilterValue.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
         Me.txtFilterValue.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Me.txtFilterValue.InputType = Jaltazo.HControls.InputTypes.Text
+        Me.txtFilterValue.InputType = Jaltazo.HControls.InputTypes.NoControl
         Me.txtFilterValue.Location = New System.Drawing.Point(68, 36)
         Me.txtFilterValue.MaxByteLength = -1
         Me.txtFilterValue.Name = "txtFilterValue"
@@ -82,7 +82,7 @@ Partial Class FilterValueDialog
         Me.txtFilterColumn.AutoWidth = False
         Me.txtFilterColumn.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
         Me.txtFilterColumn.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Me.txtFilterColumn.InputType = Jaltazo.HControls.InputTypes.Text
+        Me.txtFilterColumn.InputType = Jaltazo.HControls.InputTypes.NoControl
         Me.txtFilterColumn.Location = New System.Drawing.Point(68, 8)
         Me.txtFilterColumn.MaxByteLength = -1
         Me.txtFilterColumn.Name = "txtFilterColumn"
@@ -107,7 +107,7 @@ Partial Class FilterValueDialog
         Me.txtFilterString.AutoWidth = False
         Me.txtFilterString.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
         Me.txtFilterString.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Me.txtFilterString.InputType = Jaltazo.HControls.InputTypes.Text
+        Me.txtFilterString.InputType = Jaltazo.HControls.InputTypes.NoControl
         Me.txtFilterString.Location = New System.Drawing.Point(68, 64)
         Me.txtFilterString.MaxByteLength = -1
         Me.txtFilterString.Name = "txtFilterString"

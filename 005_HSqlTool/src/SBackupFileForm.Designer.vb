@@ -58,7 +58,7 @@ Partial Class SBackupFileForm
     	Me.txtBackupPath.AutoWidth = false
     	Me.txtBackupPath.Font = New System.Drawing.Font("ＭＳ ゴシック", 9!)
     	Me.txtBackupPath.ImeMode = System.Windows.Forms.ImeMode.NoControl
-    	Me.txtBackupPath.InputType = Jaltazo.HControls.InputTypes.[String]
+    	Me.txtBackupPath.InputType = Jaltazo.HControls.InputTypes.NoControl
     	Me.txtBackupPath.Location = New System.Drawing.Point(12, 36)
     	Me.txtBackupPath.MaxByteLength = -1
     	Me.txtBackupPath.Name = "txtBackupPath"

@@ -60,7 +60,7 @@
     	Me.txtBackupPath.AutoWidth = false
     	Me.txtBackupPath.Font = New System.Drawing.Font("ＭＳ ゴシック", 9!)
     	Me.txtBackupPath.ImeMode = System.Windows.Forms.ImeMode.NoControl
-    	Me.txtBackupPath.InputType = Jaltazo.HControls.InputTypes.[String]
+    	Me.txtBackupPath.InputType = Jaltazo.HControls.InputTypes.NoControl
     	Me.txtBackupPath.Location = New System.Drawing.Point(12, 36)
     	Me.txtBackupPath.MaxByteLength = -1
     	Me.txtBackupPath.Name = "txtBackupPath"
@@ -82,7 +82,7 @@
     	Me.txtBackupFile.AutoWidth = false
     	Me.txtBackupFile.Font = New System.Drawing.Font("ＭＳ ゴシック", 9!)
     	Me.txtBackupFile.ImeMode = System.Windows.Forms.ImeMode.NoControl
-    	Me.txtBackupFile.InputType = Jaltazo.HControls.InputTypes.[String]
+    	Me.txtBackupFile.InputType = Jaltazo.HControls.InputTypes.NoControl
     	Me.txtBackupFile.Location = New System.Drawing.Point(12, 84)
     	Me.txtBackupFile.MaxByteLength = -1
     	Me.txtBackupFile.Name = "txtBackupFile"

@@ -56,7 +56,7 @@ Partial Public Class SetRowFilterDialog
         '
         Me.txtFilterValue.AutoWidth = False
         Me.txtFilterValue.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
-        Me.txtFilterValue.InputType = Jaltazo.HControls.InputTypes.Normal
+        Me.txtFilterValue.InputType = Jaltazo.HControls.InputTypes.NoControl
         Me.txtFilterValue.Location = New System.Drawing.Point(100, 12)
         Me.txtFilterValue.MaxByteLength = -1
         Me.txtFilterValue.Name = "txtFilterValue"

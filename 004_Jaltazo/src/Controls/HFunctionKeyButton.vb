@@ -4,7 +4,7 @@ Imports System.Drawing.Drawing2D
 
 Namespace Controls
 <DefaultEvent("Click"), _
-    System.Drawing.ToolboxBitmap(GetType(Jaltazo.Controls.HString), "HFunctionKeyButton.bmp")> _
+    System.Drawing.ToolboxBitmap(GetType(Jaltazo.HString), "HFunctionKeyButton.bmp")> _
 Partial Public Class HFunctionKeyButton
     Implements IButtonControl
 

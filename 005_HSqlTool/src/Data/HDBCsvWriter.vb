@@ -46,7 +46,7 @@ Public Class HDBCsvWriter
             ' False overwrites any existing file. The text is encoded as Shift_JIS.
             Writer = New StreamWriter(FileName, False, System.Text.Encoding.GetEncoding("Shift_JIS"))
         Catch ex As Exception
-            Call MessageError(ex)
+            Call Jaltazo.Forms.Dialog.HDialog.MessageError(ex)
         End Try
     End Sub
 
@@ -124,7 +124,7 @@ Public Class HDBCsvWriter
             Next
 
         Catch ex As Exception
-            Call MessageError(ex)
+            Call Jaltazo.Forms.Dialog.HDialog.MessageError(ex)
         End Try
 
     End Function
@@ -193,7 +193,7 @@ Public Class HDBCsvWriter
             End If
 
         Catch ex As Exception
-            Call MessageError(ex)
+            Call Jaltazo.Forms.Dialog.HDialog.MessageError(ex)
         End Try
 
         Return rtv
@@ -214,7 +214,7 @@ Public Class HDBCsvWriter
             Me.Writer.Close()
 
         Catch ex As Exception
-            Call MessageError(ex)
+            Call Jaltazo.Forms.Dialog.HDialog.MessageError(ex)
         End Try
 
     End Function
