@@ -1,0 +1,79 @@
+Imports System.Threading
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Helpers for driving Windows Forms from a test: pumping the message loop, and answering the
+''' modal dialogs (ShowDialog, MessageBox) that the product opens, as a person would.
+''' </summary>
+Public Module UI
+
+    ''' <summary>Runs the message loop until cond holds or ms pass; returns cond.</summary>
+    Public Function PumpUntil(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 10000) As Boolean
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do
+            Application.DoEvents()
+            If cond() Then Return True
+            Thread.Sleep(10)
+        Loop While sw.ElapsedMilliseconds < ms
+        Return cond()
+    End Function
+
+    ''' <summary>All text shown on a form and its controls, joined.</summary>
+    Public Function TextOf(ByVal c As Control) As String
+        Dim s As String = c.Text
+        For Each child As Control In c.Controls
+            s &= " " & TextOf(child)
+        Next
+        Return s
+    End Function
+
+    ''' <summary>
+    ''' While alive, each modal dialog that opens is handed to Act (which may fill it in and press a
+    ''' button); when Act is not given, or leaves it open, it is closed with Answer. The text of
+    ''' each dialog is kept in Seen.
+    ''' </summary>
+    Public Class DialogAnswerer
+        Implements IDisposable
+
+        Private WithEvents Tmr As New System.Windows.Forms.Timer
+        Public Answer As DialogResult = DialogResult.OK
+        Public Act As Action(Of Form)
+        Public Seen As New List(Of String)
+        Private ReadOnly Handled As New List(Of Form)
+
+        Public Sub New(Optional ByVal answer As DialogResult = DialogResult.OK, Optional ByVal act As Action(Of Form) = Nothing)
+            Me.Answer = answer
+            Me.Act = act
+            Tmr.Interval = 100
+            Tmr.Start()
+        End Sub
+
+        Private Sub Tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tmr.Tick
+            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                If f.Modal AndAlso f.Visible AndAlso Not Handled.Contains(f) Then
+                    Handled.Add(f)
+                    Seen.Add(TextOf(f))
+                    If Act IsNot Nothing Then Act(f)
+                    If f.Visible AndAlso Not f.IsDisposed Then f.DialogResult = Answer
+                End If
+            Next
+            Handled.RemoveAll(Function(f) f.IsDisposed OrElse Not f.Visible)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Tmr.Stop()
+            Tmr.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>Closes every open form, so that one test's windows do not reach the next.</summary>
+    Public Sub CloseAll()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.IsMdiChild Then Continue For
+            f.Dispose()
+        Next
+        Application.DoEvents()
+    End Sub
+End Module
