@@ -1148,7 +1148,11 @@ Public Class frmMain
                 tran.Commit()
                 ' The database node, two levels up, is reloaded through its own connection, which
                 ' clears and rebuilds its folders.
-                AddTreeDatabaseInfo(CType(tn.Parent.Parent, TreeNodeDB))
+                Dim dbNode As TreeNode = tn.Parent.Parent
+                AddTreeDatabaseInfo(CType(dbNode, TreeNodeDB))
+                ' The deleted table's node is gone with the reload, so the database node takes the
+                ' selection before its table folder is expanded and selected.
+                tv.SelectedNode = dbNode
                 tv.SelectedNode.Nodes(0).Expand()
                 tv.SelectedNode = tv.SelectedNode.Nodes(0)
 

@@ -20,9 +20,11 @@ Public Module UI
         Return cond()
     End Function
 
-    ''' <summary>All text shown on a form and its controls, joined.</summary>
+    ''' <summary>All text shown on a form and its controls, joined (a message box draws its message itself).</summary>
     Public Function TextOf(ByVal c As Control) As String
         Dim s As String = c.Text
+        Dim message As Reflection.FieldInfo = c.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If message IsNot Nothing Then s &= " " & CStr(message.GetValue(c))
         For Each child As Control In c.Controls
             s &= " " & TextOf(child)
         Next
