@@ -1,7 +1,9 @@
 ' SQL Server stand-in: a console program that speaks TDS 7.x on a loopback port and keeps each
 ' database in a SQLite file (Mono.Data.Sqlite). Settings: --port N (default 1433) and
 ' --data FOLDER (default ./data), or the environment variables SQLSTUB_PORT and SQLSTUB_DATA;
-' --sa-password P sets the password of the SQL login sa when the data folder is new.
+' --sa-password P sets the password of the SQL login sa when the data folder is new. Like SQL
+' Server Browser, it answers instance queries on UDP --browser-port (default 1434, or
+' SQLSTUB_BROWSER_PORT) on the loopback address.
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Threading
@@ -17,11 +19,13 @@ Public Module Program
         Dim port As Integer = CInt(If(Environment.GetEnvironmentVariable("SQLSTUB_PORT"), "1433"))
         Dim data As String = If(Environment.GetEnvironmentVariable("SQLSTUB_DATA"), "data")
         Dim saPassword As String = ""
+        Dim browserPort As Integer = CInt(If(Environment.GetEnvironmentVariable("SQLSTUB_BROWSER_PORT"), "1434"))
         For i As Integer = 0 To args.Length - 2
             Select Case args(i)
                 Case "--port" : port = CInt(args(i + 1))
                 Case "--data" : data = args(i + 1)
                 Case "--sa-password" : saPassword = args(i + 1)
+                Case "--browser-port" : browserPort = CInt(args(i + 1))
             End Select
         Next
         Catalog = New Catalog(Path.GetFullPath(data), saPassword)
@@ -42,9 +46,33 @@ Public Module Program
             t.IsBackground = True
             t.Start()
         Next
-        Thread.Sleep(Timeout.Infinite)
+        Browser(port, browserPort)
         Return 0
     End Function
+
+    ''' <summary>
+    ''' SQL Server Resolution Protocol: to a CLNT_BCAST_EX (2) or CLNT_UCAST_EX (3) request it
+    ''' answers SVR_RESP (5) with this server's name, instance and TCP port.
+    ''' </summary>
+    Private Sub Browser(ByVal port As Integer, ByVal browserPort As Integer)
+        Dim udp As UdpClient
+        Try
+            udp = New UdpClient(New IPEndPoint(IPAddress.Loopback, browserPort))
+        Catch ex As SocketException
+            Console.WriteLine("instance queries not answered: UDP port " & browserPort & " is taken")
+            Thread.Sleep(Timeout.Infinite)
+            Return
+        End Try
+        Do
+            Dim remote As New IPEndPoint(IPAddress.Any, 0)
+            Dim request() As Byte = udp.Receive(remote)
+            If request.Length = 0 OrElse (request(0) <> 2 AndAlso request(0) <> 3) Then Continue Do
+            Dim text() As Byte = Encoding.ASCII.GetBytes("ServerName;localhost;InstanceName;MSSQLSERVER;IsClustered;No;Version;10.0.0.0;tcp;" & port & ";;")
+            Dim reply As New List(Of Byte) From {5, CByte(text.Length And &HFF), CByte(text.Length >> 8)}
+            reply.AddRange(text)
+            udp.Send(reply.ToArray(), reply.Count, remote)
+        Loop
+    End Sub
 
     Private Sub AcceptLoop(ByVal listener As TcpListener)
         Do

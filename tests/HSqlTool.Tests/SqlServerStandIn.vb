@@ -10,6 +10,8 @@ Public Class SqlServerStandIn
     Implements IDisposable
 
     Public ReadOnly Port As Integer
+    ''' <summary>The UDP port on which it answers instance queries (SQLSTUB_BROWSER_PORT for SQL-DMO).</summary>
+    Public ReadOnly BrowserPort As Integer
     Public ReadOnly DataFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "sqlstub-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly _Process As Process
 
@@ -18,8 +20,11 @@ Public Class SqlServerStandIn
         probe.Start()
         Port = CType(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
+        Using udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+            BrowserPort = CType(udp.Client.LocalEndPoint, IPEndPoint).Port
+        End Using
         Dim exe As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "SqlServer", "SqlServer.exe"))
-        _Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """ --port " & Port & " --data """ & DataFolder & """ --sa-password pw") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        _Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """ --port " & Port & " --data """ & DataFolder & """ --sa-password pw --browser-port " & BrowserPort) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         _Process.StandardOutput.ReadLine()
     End Sub
 
