@@ -293,6 +293,7 @@ Public Class BackupRestore
         LogName = Trim(dr("LogicalName"))
         LogPath = Trim(dr("PhysicalName"))
       End If
+      dr.Close()
 
       ' Folders are checked from this process, so the check matches the server's view only when
       ' run on the server's own machine.

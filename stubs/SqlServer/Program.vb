@@ -39,6 +39,12 @@ Public Module Program
                 If address Is IPAddress.Loopback Then Throw
             End Try
         Next
+        Dim udp As UdpClient = Nothing
+        Try
+            udp = New UdpClient(New IPEndPoint(IPAddress.Loopback, browserPort))
+        Catch ex As SocketException
+            Console.WriteLine("instance queries not answered: UDP port " & browserPort & " is taken")
+        End Try
         Console.WriteLine("SQL Server stand-in listening on port " & port & ", data in " & Catalog.Folder)
         For Each l As TcpListener In listeners
             Dim listener As TcpListener = l
@@ -46,7 +52,8 @@ Public Module Program
             t.IsBackground = True
             t.Start()
         Next
-        Browser(port, browserPort)
+        If udp IsNot Nothing Then Browser(udp, port)
+        Thread.Sleep(Timeout.Infinite)
         Return 0
     End Function
 
@@ -54,15 +61,7 @@ Public Module Program
     ''' SQL Server Resolution Protocol: to a CLNT_BCAST_EX (2) or CLNT_UCAST_EX (3) request it
     ''' answers SVR_RESP (5) with this server's name, instance and TCP port.
     ''' </summary>
-    Private Sub Browser(ByVal port As Integer, ByVal browserPort As Integer)
-        Dim udp As UdpClient
-        Try
-            udp = New UdpClient(New IPEndPoint(IPAddress.Loopback, browserPort))
-        Catch ex As SocketException
-            Console.WriteLine("instance queries not answered: UDP port " & browserPort & " is taken")
-            Thread.Sleep(Timeout.Infinite)
-            Return
-        End Try
+    Private Sub Browser(ByVal udp As UdpClient, ByVal port As Integer)
         Do
             Dim remote As New IPEndPoint(IPAddress.Any, 0)
             Dim request() As Byte = udp.Receive(remote)

@@ -15,7 +15,8 @@ Public Module MainWindow
         Jaltazo.HSerialize.Serialize(prm, HSqlTool.SettingParam.XML_FILENAME)
         Dim frm As New HSqlTool.frmMain
         frm.Show()
-        PumpUntil(Function() frm.PanelTree.Visible AndAlso frm.tv.Nodes.Count > 0)
+        Xunit.Assert.True(PumpUntil(Function() frm.PanelTree.Visible AndAlso frm.tv.Nodes.Count > 0),
+            "tree not built; open forms: " & String.Join(" | ", Application.OpenForms.Cast(Of Form).Select(Function(f) TextOf(f))))
         Return frm
     End Function
 

@@ -70,6 +70,30 @@ Public Module UI
         End Sub
     End Class
 
+    ''' <summary>Descendant controls of c, depth first.</summary>
+    Public Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
+    End Function
+
+    ''' <summary>The common dialog (file, folder, colour) whose window f is; Nothing for other forms.</summary>
+    Public Function DialogOf(ByVal f As Form) As CommonDialog
+        Dim owner As Reflection.FieldInfo = f.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If f.GetType().DeclaringType IsNot GetType(CommonDialog) OrElse owner Is Nothing Then Return Nothing
+        Return CType(owner.GetValue(f), CommonDialog)
+    End Function
+
+    Public Function IsFileDialog(ByVal f As Form) As Boolean
+        Return TypeOf DialogOf(f) Is FileDialog
+    End Function
+
+    ''' <summary>Types path into the file name box of a file dialog's window and presses its Open/Save button.</summary>
+    Public Sub AnswerFileDialog(ByVal f As Form, ByVal path As String)
+        Dim dialog As FileDialog = CType(DialogOf(f), FileDialog)
+        Dim field = Function(name As String) GetType(FileDialog).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)
+        CType(field("fileNameComboBox"), ComboBox).Text = path
+        CType(field("openSaveButton"), Button).PerformClick()
+    End Sub
+
     ''' <summary>Closes every open form, so that one test's windows do not reach the next.</summary>
     Public Sub CloseAll()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
