@@ -168,11 +168,17 @@ Public Class FilterValueDialog
                         Me.txtFilterString.Text = Me.ColumnName & " LIKE '*" & Me.txtFilterValue.Text & "'"
                     End If
                 Case "で終わらない"
+                    If Me.ColumnDataType = ColumnDataTypes.TypeString Then
+                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '*" & Me.txtFilterValue.Text & "'"
+                    End If
                 Case "を含む"
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
                         Me.txtFilterString.Text = Me.ColumnName & " LIKE '*" & Me.txtFilterValue.Text & "*'"
                     End If
                 Case "を含まない"
+                    If Me.ColumnDataType = ColumnDataTypes.TypeString Then
+                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '*" & Me.txtFilterValue.Text & "*'"
+                    End If
                 Case "NULL"
                     Me.txtFilterString.Text = Me.ColumnName & " IS NULL"
                     Me.txtFilterValue.Enabled = False

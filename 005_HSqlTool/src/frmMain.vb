@@ -1032,14 +1032,14 @@ Public Class frmMain
             If tn.Type = TreeNodeDB.Types.RootTable Then
                 OpenDB(tn, tn.DatabaseName, cn)
 
-                Dim tbl As New DataTable
+                Dim tbl As New DataTable(tn.Text)
                 GetListTable(cn, tbl, Nothing)
                 Dim frm As DisplayTableForm = New DisplayTableForm
 
                 frm.TableName = tn.Text
                 frm.ds.Tables.Add(tbl)
                 frm.Text = tn.DatabaseName & " - " & tn.Text
-                frm.StatusBar.Text = "データベース：" & tn.DatabaseName & " テーブル数：" & tn.Text
+                frm.StatusBar.Text = "データベース：" & tn.DatabaseName & " テーブル数：" & tbl.Rows.Count
                 frm.ShowForm(Me)
             End If
         Catch ex As Exception

@@ -43,7 +43,7 @@ Public Class StartTests
                         End If
                         f.Show()
                         PumpUntil(Function() False, 300)
-                        f.Close()
+                        EndForm(f)
                         PumpUntil(Function() False, 100)
                     Catch ex As Exception
                         failures.Add(t.FullName & ": " & ex.GetBaseException().Message)

@@ -58,7 +58,7 @@ Public Module UI
                     Handled.Add(f)
                     Seen.Add(TextOf(f))
                     If Act IsNot Nothing Then Act(f)
-                    If f.Visible AndAlso Not f.IsDisposed Then f.DialogResult = Answer
+                    If f.Visible AndAlso Not f.IsDisposed AndAlso f.DialogResult = DialogResult.None Then f.DialogResult = Answer
                 End If
             Next
             Handled.RemoveAll(Function(f) f.IsDisposed OrElse Not f.Visible)
@@ -69,6 +69,15 @@ Public Module UI
             Tmr.Dispose()
         End Sub
     End Class
+
+    ''' <summary>
+    ''' Closes f. HSysInfo's window is hidden instead: started with arguments (as this test process
+    ''' is) its Load recreates its handle, and once disposed, Mono keeps sending that old X window
+    ''' paint messages that flood every later message loop of the process.
+    ''' </summary>
+    Public Sub EndForm(ByVal f As Form)
+        If TypeOf f Is HSysInfo.frmMain Then f.Hide() Else f.Dispose()
+    End Sub
 
     ''' <summary>Descendant controls of c, depth first.</summary>
     Public Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
@@ -98,7 +107,7 @@ Public Module UI
     Public Sub CloseAll()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.IsMdiChild Then Continue For
-            f.Dispose()
+            EndForm(f)
         Next
         Application.DoEvents()
     End Sub
