@@ -33,6 +33,17 @@ Public Class HDataGridButtonColumn
     Dim isAddHandler As Boolean
 
     Public Event Button_Click(ByVal sender As Object, ByVal ev As EventArgs)
+
+    ''' <summary>
+    ''' Every cell shows Label, and so does the button placed over the cell being edited.
+    ''' </summary>
+    Public Sub New(ByVal Label As String)
+        MyBase.New()
+        buttonLabel = Label
+        ColButton = New Button
+        ColButton.Text = Label
+        ColButton.Visible = False
+    End Sub
     ''' <summary>
     ''' Detaches the handlers so the hidden button raises no events after a cancelled edit. The next
     ''' Edit attaches them again.

@@ -43,9 +43,8 @@ Public Class HString
             End If
             ' 取得したいバイト数が指定されている場合
         Else
-            If lvBytes.GetUpperBound(0) + 1 > Length Then
-                lvStr = lvEncoding.GetString(lvBytes, Start - 1, Length)
-            End If
+            ' 開始位置から末尾までが取得したいバイト数に満たない場合は、末尾までを返す
+            lvStr = lvEncoding.GetString(lvBytes, Start - 1, Math.Min(Length, lvBytes.Length - (Start - 1)))
         End If
 
         Return lvStr

@@ -57,11 +57,18 @@ Public Module UI
                 If f.Modal AndAlso f.Visible AndAlso Not Handled.Contains(f) Then
                     Handled.Add(f)
                     Seen.Add(TextOf(f))
-                    If Act IsNot Nothing Then Act(f)
-                    If f.Visible AndAlso Not f.IsDisposed AndAlso f.DialogResult = DialogResult.None Then f.DialogResult = Answer
+                    ' Answered from the dialog's own message loop, so that the timer keeps
+                    ' answering the dialogs that this answer opens in turn.
+                    Dim dialog As Form = f
+                    f.BeginInvoke(New MethodInvoker(Sub() Answer_(dialog)))
                 End If
             Next
             Handled.RemoveAll(Function(f) f.IsDisposed OrElse Not f.Visible)
+        End Sub
+
+        Private Sub Answer_(ByVal f As Form)
+            If Act IsNot Nothing Then Act(f)
+            If f.Visible AndAlso Not f.IsDisposed AndAlso f.DialogResult = DialogResult.None Then f.DialogResult = Answer
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -78,6 +85,51 @@ Public Module UI
     Public Sub EndForm(ByVal f As Form)
         If TypeOf f Is HSysInfo.frmMain Then f.Hide() Else f.Dispose()
     End Sub
+
+    ''' <summary>A key going down on c, as from the keyboard.</summary>
+    Public Sub KeyDown(ByVal c As Control, ByVal keys As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(keys)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A character typed into c; True when c refuses it.</summary>
+    Public Function Refused(ByVal c As Control, ByVal ch As Char) As Boolean
+        Dim e As New KeyPressEventArgs(ch)
+        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {e})
+        Return e.Handled
+    End Function
+
+    ''' <summary>A form holding the given controls one below another, shown.</summary>
+    Public Function Host(ParamArray ByVal controls() As Control) As Form
+        Dim f As New Form With {.Width = 600, .Height = 400}
+        Dim top As Integer = 5
+        For Each c As Control In controls
+            c.Top = top
+            top += c.Height + 5
+            f.Controls.Add(c)
+        Next
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>The control drawn into a bitmap.</summary>
+    Public Function Render(ByVal c As Control) As Bitmap
+        Dim b As New Bitmap(c.Width, c.Height)
+        c.DrawToBitmap(b, New Rectangle(0, 0, c.Width, c.Height))
+        Return b
+    End Function
+
+    ''' <summary>How many pixels of the bitmap have the colour.</summary>
+    Public Function Pixels(ByVal b As Bitmap, ByVal colour As Color) As Integer
+        Dim n As Integer = 0
+        For x As Integer = 0 To b.Width - 1
+            For y As Integer = 0 To b.Height - 1
+                If b.GetPixel(x, y).ToArgb() = colour.ToArgb() Then n += 1
+            Next
+        Next
+        Return n
+    End Function
 
     ''' <summary>Descendant controls of c, depth first.</summary>
     Public Function Descendants(ByVal c As Control) As IEnumerable(Of Control)

@@ -71,6 +71,13 @@ Public Class HMainForm
   End Sub
 
   Private Sub mnuToolOption_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolOption.Click
+    Try
+      'データベース設定画面を開く
+      Dim frm As New Tools.HSetDatabase()
+      frm.ShowDialog(Me)
+    Catch ex As Exception
+      Jaltazo.Forms.Dialog.HDialog.MessageError(ex)
+    End Try
   End Sub
 
   Private Sub mnuHelpSysInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpSysInfo.Click

@@ -45,7 +45,23 @@ Partial Public Class HSetDatabase
     ''' 接続テスト
     ''' </summary>
     Private Sub btnTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTest.Click
-        Forms.Dialog.HDialog.MessageOK("実装されていません", "")
+        If Not fncCheckSetting() Then Exit Sub
+        ' 入力中のインスタンス名とデータベース名で、設定のログイン方法のまま接続してみる
+        Dim lvParam As New Parameter.HDatabase
+        lvParam.InstanceName = Me.ibxInstanceName.Text
+        lvParam.DatabaseName = Me.ibxDatabaseName.Text
+        lvParam.LoginMode = Me.ParamDB.LoginMode
+        lvParam.UserID = Me.ParamDB.UserID
+        lvParam.Password = Me.ParamDB.Password
+        Dim cn As New SqlClient.SqlConnection(Data.HSql.CreateConnectionString(lvParam))
+        Try
+            cn.Open()
+            Forms.Dialog.HDialog.MessageOK("接続に成功しました。", "")
+        Catch ex As Exception
+            Forms.Dialog.HDialog.MessageError("接続できませんでした。" & vbCrLf & ex.Message)
+        Finally
+            cn.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -108,7 +124,8 @@ Partial Public Class HSetDatabase
     ''' OKボタンクリック時
     ''' </summary>
     Private Sub HSetDatabase_OkButtonClick(ByVal sender As Object, ByVal e As HDialogEventArgs) Handles Me.OkButtonClick
-
+        ' 入力が足りない間は閉じない
+        e.Cancel = Not fncCheckSetting()
     End Sub
 
 #End Region

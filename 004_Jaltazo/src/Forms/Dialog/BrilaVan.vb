@@ -435,6 +435,16 @@ Public Class HSql
 
     Public Shared Function ExistDatabase(ByVal cn As SqlClient.SqlConnection, ByVal dbname As String) As Boolean
         Dim flag As Boolean = False
+        Dim ds As New DataSet
+
+        ' The trimmed name is passed as a parameter and matched by the server against every
+        ' database. A query failure goes to the caller.
+        Dim cmdd As New SqlClient.SqlDataAdapter("SELECT name FROM sysdatabases WHERE name = @dbname", cn)
+        cmdd.SelectCommand.Parameters.AddWithValue("@dbname", Trim(dbname))
+        cmdd.Fill(ds, "sysdatabases")
+        If ds.Tables("sysdatabases").Rows.Count > 0 Then
+            flag = True
+        End If
         Return flag
     End Function
 
