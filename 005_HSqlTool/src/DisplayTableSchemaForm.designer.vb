@@ -46,7 +46,7 @@ Partial Class DisplayTableSchemaForm
         Me.GridView.Name = "GridView"
         Me.GridView.SelectionBackColor = System.Drawing.Color.RoyalBlue
         Me.GridView.Size = New System.Drawing.Size(812, 468)
-        Me.GridView.TabDirection = Jaltazo.HDataGrid.TabDirections.Vertical
+        Me.GridView.TabDirection = Jaltazo.HDataGrid.TabDirections.Horizontal
         Me.GridView.TabIndex = 3
         '
         'DisplayTableSchemaForm
