@@ -310,11 +310,7 @@ Public Class Engine
             If c.Kind = ColumnKind.Text Then c.Max = rows.Any(Function(r) r(i) IsNot Nothing AndAlso Convert.ToString(r(i)).Length > 4000)
             columns.Add(c)
         Next
-        reply.ColMetadata(columns)
-        For Each r As Object() In rows
-            reply.Row(columns, r)
-        Next
-        reply.Done(&H11, rows.Count)
+        reply.ResultSet(columns, rows, &H11)
     End Sub
 
     Private Sub SendError(ByVal ex As Exception, ByVal reply As TdsWriter)
@@ -414,11 +410,7 @@ Public Class Engine
             Dim i As Integer = columns.Count
             columns.Add(New ResultColumn With {.Name = n, .Kind = If(list.Count > 0 AndAlso TypeOf list(0)(i) Is Integer, ColumnKind.Int32, ColumnKind.Text)})
         Next
-        reply.ColMetadata(columns)
-        For Each r As Object() In list
-            reply.Row(columns, r)
-        Next
-        reply.Done(&H10, list.Count)
+        reply.ResultSet(columns, list, &H10)
     End Sub
 #End Region
 

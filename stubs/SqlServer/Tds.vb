@@ -236,6 +236,15 @@ Public Class TdsWriter
         Next
     End Sub
 
+    ''' <summary>A whole result set: its columns, its rows, then DONE with doneStatus.</summary>
+    Public Sub ResultSet(ByVal columns As List(Of ResultColumn), ByVal rows As List(Of Object()), ByVal doneStatus As UShort)
+        ColMetadata(columns)
+        For Each r As Object() In rows
+            Row(columns, r)
+        Next
+        Done(doneStatus, rows.Count)
+    End Sub
+
     Public Shared Function ToDate(ByVal v As Object) As DateTime
         If TypeOf v Is DateTime Then Return CType(v, DateTime)
         Return DateTime.Parse(Convert.ToString(v), Globalization.CultureInfo.InvariantCulture)
