@@ -58,7 +58,7 @@ Public Class Session
     ' Options: VERSION, ENCRYPTION (2 = not supported, so LOGIN7 comes in clear), INSTOPT,
     ' THREADID, MARS (off), terminator.
     Private Sub PreLogin(ByVal reply As TdsWriter)
-        Dim payload() As Byte = {10, 0, 0, 0, 0, 0, 2, 0, 0, 0}
+        Dim payload() As Byte = {10, 0, 0, 0, 0, 0, 2, 0, 0}
         Dim options As New List(Of Byte())
         options.Add(New Byte() {0, 0, 0, 6})
         options.Add(New Byte() {1, 0, 6, 1})
@@ -72,12 +72,11 @@ Public Class Session
             b.AddRange({o(0), CByte(offset >> 8), CByte(offset And &HFF), 0, o(3)})
         Next
         b.Add(&HFF)
-        b.AddRange(payload.Take(9))
+        b.AddRange(payload)
         reply.Bytes(b.ToArray())
     End Sub
 
     Private Function Login(ByVal msg() As Byte, ByVal reply As TdsWriter) As Boolean
-        Dim r As New TdsReader(msg)
         _TdsVersion = CUInt(BitConverter.ToInt32(msg, 4)) And &HFFFFFFFFUI
         Dim packetSize As Integer = BitConverter.ToInt32(msg, 8)
         If packetSize >= 512 AndAlso packetSize <= 32767 Then _Tds.PacketSize = packetSize
