@@ -55,7 +55,11 @@ Public Class HSysInfoTests
                       Return started IsNot Nothing
                   End Function)
         Dim args As String = CommandLine(started)
-        started.Kill()
+        ' Its window loads only when its assemblies are found; without them it ends at once.
+        PumpUntil(Function() started.HasExited, 5000)
+        Dim running As Boolean = Not started.HasExited
+        If running Then started.Kill()
+        Assert.True(running, "HSysInfo ended on its own")
         For Each f As String In IO.Directory.GetFiles(Folder, "*.exe").Concat(IO.Directory.GetFiles(Folder, "*.dll"))
             Assert.Contains(f, args)
         Next
