@@ -67,8 +67,8 @@ Imports System.Drawing.Drawing2D
 
         e.Graphics.DrawString(TabPages.Item(e.Index).Text, e.Font, br, buffer, sf)
 
-        '不要となった Graphics を後始末する。
-        g.Dispose()
+        '不要となった Graphics (ハンドルから作ったもの) を後始末する。
+        If g IsNot e.Graphics Then g.Dispose()
 
     End Sub
 

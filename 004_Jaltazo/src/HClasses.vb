@@ -44,7 +44,14 @@ Public Class HString
             ' 取得したいバイト数が指定されている場合
         Else
             ' 開始位置から末尾までが取得したいバイト数に満たない場合は、末尾までを返す
-            lvStr = lvEncoding.GetString(lvBytes, Start - 1, Math.Min(Length, lvBytes.Length - (Start - 1)))
+            Dim lvEnd As Integer = Start - 1 + Math.Min(Length, lvBytes.Length - (Start - 1))
+            ' 末尾が全角文字の途中にかかる場合は、その文字を含めない
+            Dim lvWhole As Integer = 0
+            For Each lvChar As Char In Value
+                If lvWhole + lvEncoding.GetByteCount(lvChar) > lvEnd Then Exit For
+                lvWhole += lvEncoding.GetByteCount(lvChar)
+            Next
+            lvStr = lvEncoding.GetString(lvBytes, Start - 1, lvWhole - (Start - 1))
         End If
 
         Return lvStr

@@ -331,9 +331,11 @@ Public Class Engine
         reply.Done(&H2, 0)
     End Sub
 
-    ''' <summary>A name as written ([x], x, 'x' or @param).</summary>
+    ''' <summary>A name as written ([x], x, 'x' or @param); SQL Server refuses an empty one.</summary>
     Private Shared Function Name(ByVal token As String, ByVal params As Dictionary(Of String, Object)) As String
-        Return Unquote(CStr(Value(token, params)))
+        Dim db As String = Unquote(CStr(Value(token, params)))
+        If db = "" Then Throw New StandInException(1038, "An object or column name is missing or empty.")
+        Return db
     End Function
 
     Private Shared Function Unquote(ByVal s As String) As String

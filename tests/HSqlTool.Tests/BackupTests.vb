@@ -64,15 +64,21 @@ Public Class BackupTests
         Server.Execute("Sales", "DELETE FROM Customer WHERE id = 2")
         Dim db As TreeNode = Child(frm.tv.Nodes(0).Nodes(0), "Sales")
         Dim offeredName As String = Nothing
+        Dim target As String = ""
         Using answerer As New DialogAnswerer(DialogResult.OK, Sub(f)
                                                                   If IsFileDialog(f) Then AnswerFileDialog(f, archive)
                                                                   If TypeOf f Is HSqlTool.SetDbNameForm Then
                                                                       Dim setName As HSqlTool.SetDbNameForm = CType(f, HSqlTool.SetDbNameForm)
                                                                       offeredName = setName.txtDatabaseName.Text
-                                                                      setName.txtDatabaseName.Text = "Sales2"
+                                                                      setName.txtDatabaseName.Text = target
                                                                       setName.btnOk.PerformClick()
                                                                   End If
                                                               End Sub)
+            ' An empty name is refused by the server, whose message the program shows.
+            Choose(frm, db, frm.mnuDbRestore)
+            Assert.Contains("An object or column name is missing or empty.", answerer.Seen.Last())
+            Assert.Equal(0L, Server.Scalar("master", "SELECT count(*) FROM sysdatabases WHERE name = ''"))
+            target = "Sales2"
             Choose(frm, db, frm.mnuDbRestore)
             Assert.Contains("リストアが完了しました。", answerer.Seen.Last())
         End Using

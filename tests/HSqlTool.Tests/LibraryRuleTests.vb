@@ -12,6 +12,8 @@ Public Class LibraryRuleTests
         Assert.Equal("cd", HString.MidB("abcdef", 3, 2))
         Assert.Equal("あ", HString.MidB("aあいb", 2, 2))
         Assert.Equal("いb", HString.MidB("aあいb", 4))
+        ' A cut inside a double-byte character leaves that character out.
+        Assert.Equal("abcde", HString.MidB("abcde漢", 1, 6))
         Assert.True(HString.IsHankaku("abcｱ"))
         Assert.False(HString.IsHankaku("abcあ"))
         Assert.Equal("x,y", HString.RemoveDoubleQuotation("""x,y"""))
@@ -104,6 +106,17 @@ Public Class LibraryRuleTests
         Assert.Equal("名前 3", read.Rows(2)("name"))
         ' The reader measures against all lines of the file, header included.
         Assert.Equal({17, 33, 50, 67, 83}, progress.ToArray())
+
+        ' Without TrimAll, a Guid column is written as its text too.
+        Dim ids As New DataTable("ids")
+        ids.Columns.Add("id", GetType(Guid))
+        Dim id As Guid = Guid.NewGuid()
+        ids.Rows.Add(id)
+        Dim plain As New Jaltazo.Data.HCsvWriter(file)
+        plain.WriteAll(ids)
+        plain.Close()
+        Assert.Equal({id.ToString()}, IO.File.ReadAllLines(file))
+        IO.File.Delete(file)
     End Sub
 
     <Fact>

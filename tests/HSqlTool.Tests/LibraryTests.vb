@@ -47,6 +47,7 @@ Public Class LibraryTests
         AddHandler child.FunctionKeyClick, Sub(s, e) pressed.Add(e.Keys)
         child.ShowForm(parent)
         Assert.Same(parent, child.MdiParent)
+        Assert.NotNull(child.GetIcon())
         KeyDown(child, Keys.F4)
         Assert.Equal({Keys.F4}, pressed.ToArray())
         KeyDown(child, Keys.Shift Or Keys.ShiftKey)
@@ -244,6 +245,8 @@ Public Class LibraryTests
         Dim f As Form = Host(box, plain)
         box.Text = "あいう"
         Assert.Equal("あい", box.Text)
+        box.Text = "abc漢"
+        Assert.Equal("abc", box.Text)
         box.InputType = HControls.InputTypes.Numeric
         Assert.True(Refused(box, "a"c))
         Assert.False(Refused(box, "7"c))
@@ -311,12 +314,16 @@ Public Class LibraryTests
         Dim designed As New Form
         HDesign.FormDesign(designed)
         Dim onDesigned As New HTabControl With {.Width = 200, .Height = 100}
-        onDesigned.TabPages.Add("一覧")
+        For Each caption As String In {"一覧", "明細", "設定"}
+            onDesigned.TabPages.Add(caption)
+        Next
         designed.Controls.Add(onDesigned)
         designed.Show()
         onDesigned.Refresh()
         Application.DoEvents()
         Assert.Equal(TabDrawMode.OwnerDrawFixed, onDesigned.DrawMode)
+        ' Every tab is painted with the same Graphics, so the form stays open.
+        Assert.True(designed.Visible AndAlso Not designed.IsDisposed)
     End Sub
 
     <Fact>

@@ -95,7 +95,7 @@ Public Class HCsvWriter
 
                     Else
                         If DataType Is System.Type.GetType("System.Guid") Then
-
+                            TempLine = TempLine & CType(TableName.Rows(r)(c), Guid).ToString
                         Else
                             TempLine = TempLine & CStr(TableName.Rows(r)(c))
                         End If
