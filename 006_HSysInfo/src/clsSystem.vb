@@ -82,8 +82,11 @@ Public Class clsSystem
         End If
 
         sysinfo &= "■システム情報" & vbCrLf
-        Dim fI As FileVersionInfo = FileVersionInfo.GetVersionInfo(sysinfopath)
-        sysinfo &= vbTab & "バージョン" & fI.ProductVersion & vbCrLf
+        ' Like the files above, a path that does not exist (the default "") writes no version line.
+        If File.Exists(sysinfopath) Then
+            Dim fI As FileVersionInfo = FileVersionInfo.GetVersionInfo(sysinfopath)
+            sysinfo &= vbTab & "バージョン" & fI.ProductVersion & vbCrLf
+        End If
         sysinfo &= vbCrLf
 
         sysinfo &= "■OS/メモリ情報" & vbCrLf

@@ -133,18 +133,20 @@ Public Class frmMain
             For i = 0 To msgBody.Length - 1
                 work = msgBody.Chars(i)
 
-                ' Each CR becomes an encoded CR LF line break and each tab four spaces.
+                ' Each LF (a CR LF or a lone LF) becomes an encoded CR LF line break, each tab four
+                ' spaces, and every other character is URL-encoded.
                 If work = ControlChars.Cr Then
+                ElseIf work = ControlChars.Lf Then
                     setData = setData & "%0D%0A"
                 ElseIf work = ControlChars.Tab Then
                     setData = setData & "    "
                 Else
-                    setData = setData & work
+                    setData = setData & Uri.EscapeDataString(work)
                 End If
             Next
 
             Dim StrMAIL As String
-            StrMAIL = "mailto:" + strTo + "?subject=" + title + "&body=" + setData
+            StrMAIL = "mailto:" + strTo + "?subject=" + Uri.EscapeDataString(title) + "&body=" + setData
 
             Process.Start(StrMAIL)
         Catch eX As Exception

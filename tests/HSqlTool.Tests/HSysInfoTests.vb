@@ -24,6 +24,8 @@ Public Class HSysInfoTests
         Assert.Matches("利用可能な物理メモリ：\d+MB", report)
         Assert.Matches(vbTab & "/ ハードディスク" & vbCrLf & vbTab & vbTab & "容量：" & vbTab & "\d+\.\d\dGBバイト", report)
         Assert.EndsWith(vbCrLf & "test comment", report)
+        ' Without the program's own path (the default "") the report is still made.
+        Assert.Contains("■OS/メモリ情報", New HSysInfo.clsSystem().GetAllSystemInformation())
     End Sub
 
     <Fact>
