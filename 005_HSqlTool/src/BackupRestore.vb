@@ -39,7 +39,12 @@ Public Class BackupRestore
       DbFileName = BackupTempFolder & DataBaseName & ".dat"
 
 
-      BackupDb(cn, DataBaseName, DbFileName)
+      ' A failed backup has shown its error; no archive is made and no completion is reported.
+      If BackupDb(cn, DataBaseName, DbFileName) = False Then
+        IO.Directory.Delete(BackupTempFolder, True)
+        Cursor.Current = Cursors.Default
+        Exit Sub
+      End If
 
       Dim Files() As String = IO.Directory.GetFiles(BackupTempFolder)
       CreatedFile = BackupPath & BackupFile & ".lzh"
@@ -79,7 +84,7 @@ Public Class BackupRestore
       Dim BackupExtractFolder As String     '解凍したファイルを格納するフォルダ
       BackupExtractFolder = Jaltazo.HEnvironment.GetEnvironmentFolder(Jaltazo.HEnvironment.FolderTypes.Backup, False)
       If Directory.Exists(BackupExtractFolder) = False Then
-        BackupExtractFolder = Application.ExecutablePath
+        BackupExtractFolder = Application.StartupPath
       End If
       Application.DoEvents()
       BackupFile = HDialog.OpenFile("*.lzh", BackupExtractFolder, "lzh", "バックアップ", "")
@@ -139,7 +144,10 @@ Public Class BackupRestore
         frm.DbPath = DbPath
         frm.LogPath = LogPath
         frm.InstanceName = InstanceName
-        If frm.ShowDialog = DialogResult.Cancel Then Exit Sub
+        If frm.ShowDialog = DialogResult.Cancel Then
+          If ExtractFolder <> "" Then IO.Directory.Delete(ExtractFolder, True)
+          Exit Sub
+        End If
         dbnm = frm.DatabaseName
         DbName = frm.DbName
         LogName = frm.LogName
@@ -168,7 +176,7 @@ Public Class BackupRestore
   End Sub
 
   ''' <summary>
-  ''' Returns True if any sp_who session is on dbname, or if the query fails.
+  ''' Returns True if any sp_who session is on dbname, or if the query fails (its error is shown).
   ''' </summary>
   Public Shared Function CheckDbUsing(ByVal cn As SqlConnection, ByVal dbname As String) As Boolean
     Dim dr As SqlDataReader = Nothing
@@ -200,6 +208,7 @@ Public Class BackupRestore
       End If
     Catch ex As Exception
       If dr IsNot Nothing Then dr.Close()
+      ErrorDialog.MessageError(ex)
       Return True
     End Try
     Return False
@@ -277,18 +286,19 @@ Public Class BackupRestore
   Public Shared Function CheckRestore(ByVal cn As SqlConnection, ByVal DbFileName As String, Optional ByRef DbName As String = "", _
     Optional ByRef LogName As String = "", Optional ByRef DbPath As String = "", Optional ByRef LogPath As String = "") As Boolean
 
+    Dim dr As SqlDataReader = Nothing
     Try
       Dim sql As String
       sql = "RESTORE FILELISTONLY FROM DISK=@DbFileName WITH FILE=1"
       Dim Com As New SqlCommand(sql, cn)
       Com.Parameters.AddWithValue("@DbFileName", DbFileName)
-      Dim dr As SqlDataReader
       dr = Com.ExecuteReader()
       If dr.HasRows Then
         dr.Read()
         DbName = Trim(dr("LogicalName"))
         DbPath = Trim(dr("PhysicalName"))
-        ' A backup with only one file row throws here and ends in the catch, returning False.
+        ' A backup with only one file row throws here and ends in the catch, which closes the
+        ' reader so the restore can still use the connection, and returns False.
         dr.Read()
         LogName = Trim(dr("LogicalName"))
         LogPath = Trim(dr("PhysicalName"))
@@ -304,6 +314,7 @@ Public Class BackupRestore
         Return False
       End If
     Catch ex As Exception
+      If dr IsNot Nothing Then dr.Close()
       ErrorDialog.MessageError(ex)
       Return False
     End Try

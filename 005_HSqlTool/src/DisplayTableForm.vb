@@ -98,6 +98,8 @@ Public Class DisplayTableForm
 
     Private Sub ExportData()
         Dim FileNmae As String
+        ' An export already running (its progress lets keys through) is not started again.
+        If Bar IsNot Nothing Then Exit Sub
         Try
             ' The default file name is the table name plus .csv in the export folder.
             FileNmae = SaveFile(Me.TableName + ".csv", HEnvironment.GetEnvironmentFolder(HEnvironment.FolderTypes.ExportFolder, False), "csv", "カンマ区切りテキスト", "")
@@ -194,7 +196,8 @@ Public Class DisplayTableForm
             ' one grid column per table column in table order.
             [Column] = GridView.CurrentCell.ColumnNumber
 
-            Value = dbStr(dr(Column), "")
+            ' A database NULL gives Nothing, so the filters can tell it from an empty string.
+            Value = dbStr(dr(Column), Nothing)
             GetCurrentItem = True
         Catch ex As Exception
             ErrorDialog.MessageError(ex)
@@ -216,13 +219,17 @@ Public Class DisplayTableForm
                 Exit Sub
             End If
 
+            ' Doubling quotes keeps the value inside the literal, e.g. column Name with value O'Neil
+            ' gives [Name]='O''Neil'. The brackets let any column name through, and a NULL cell
+            ' gives [Name] IS NULL.
+            Dim Condition As String = "[" + ds.Tables(0).Columns(Column).ColumnName + "]='" + Replace(Value, "'", "''") + "'"
+            If Value Is Nothing Then Condition = "[" + ds.Tables(0).Columns(Column).ColumnName + "] IS NULL"
             If ds.Tables(0).DefaultView.RowFilter = "" Then
-                ' Doubling quotes keeps the value inside the literal, e.g. column Name with value
-                ' O'Neil gives Name='O''Neil'.
-                ds.Tables(0).DefaultView.RowFilter = ds.Tables(0).Columns(Column).ColumnName + "='" + Replace(Value, "'", "''") + "'"
+                ds.Tables(0).DefaultView.RowFilter = Condition
             Else
-                ' Each pick is joined with AND, so repeated picks narrow the rows further.
-                ds.Tables(0).DefaultView.RowFilter = ds.Tables(0).DefaultView.RowFilter + " AND " + ds.Tables(0).Columns(Column).ColumnName + "='" + Replace(Value, "'", "''") + "'"
+                ' Each pick is joined with AND, so repeated picks narrow the rows further. The
+                ' existing filter is kept whole in parentheses, so an OR in it binds first.
+                ds.Tables(0).DefaultView.RowFilter = "(" + ds.Tables(0).DefaultView.RowFilter + ") AND " + Condition
             End If
             DisplayStatus()
         Catch ex As Exception
@@ -244,10 +251,12 @@ Public Class DisplayTableForm
                 Exit Sub
             End If
 
+            Dim Condition As String = "[" + ds.Tables(0).Columns(Column).ColumnName + "]<>'" + Replace(Value, "'", "''") + "'"
+            If Value Is Nothing Then Condition = "[" + ds.Tables(0).Columns(Column).ColumnName + "] IS NOT NULL"
             If ds.Tables(0).DefaultView.RowFilter = "" Then
-                ds.Tables(0).DefaultView.RowFilter = ds.Tables(0).Columns(Column).ColumnName + "<>'" + Replace(Value, "'", "''") + "'"
+                ds.Tables(0).DefaultView.RowFilter = Condition
             Else
-                ds.Tables(0).DefaultView.RowFilter = ds.Tables(0).DefaultView.RowFilter + " AND " + ds.Tables(0).Columns(Column).ColumnName + "<>'" + Replace(Value, "'", "''") + "'"
+                ds.Tables(0).DefaultView.RowFilter = "(" + ds.Tables(0).DefaultView.RowFilter + ") AND " + Condition
             End If
 
             DisplayStatus()
@@ -273,18 +282,19 @@ Public Class DisplayTableForm
                 Exit Sub
             End If
 
-            flt.ColumnName = ds.Tables(0).Columns(Column).ColumnName
+            flt.ColumnName = "[" + ds.Tables(0).Columns(Column).ColumnName + "]"
             flt.ColumnType = ds.Tables(0).Columns(Column).DataType
 
             flt.txtFilterValue.Text = Value
 
             If flt.ShowDialog(Me) = DialogResult.OK Then
                 ' The AND joiner is added only when a filter already exists, so a first condition
-                ' has no leading AND.
+                ' has no leading AND. Both sides are kept whole in parentheses, so an OR in
+                ' either binds first.
                 If ds.Tables(0).DefaultView.RowFilter <> "" Then
-                    flt.FilterString = " AND " + flt.FilterString
+                    flt.FilterString = "(" + ds.Tables(0).DefaultView.RowFilter + ") AND (" + flt.FilterString + ")"
                 End If
-                ds.Tables(0).DefaultView.RowFilter = ds.Tables(0).DefaultView.RowFilter + flt.FilterString
+                ds.Tables(0).DefaultView.RowFilter = flt.FilterString
                 DisplayStatus()
             End If
         Catch ex As Exception

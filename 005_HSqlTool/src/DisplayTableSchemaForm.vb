@@ -53,6 +53,8 @@ Public Class DisplayTableSchemaForm
     End Sub
 
     Private Sub ExportData()
+        ' An export already running (its progress lets keys through) is not started again.
+        If Bar IsNot Nothing Then Exit Sub
         Try
 
             Dim FileName As String = HDialog.SaveFile(Me.TableName & "_Schema.csv", Jaltazo.HEnvironment.GetEnvironmentFolder(Jaltazo.HEnvironment.FolderTypes.PC_MyDocuments), "csv", "カンマ区切りテキスト", "")

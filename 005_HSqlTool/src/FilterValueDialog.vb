@@ -115,41 +115,42 @@ Public Class FilterValueDialog
             Select Case Me.cboOperator.Text
                 Case "と等しい"
                     ' Numeric columns get the value unquoted and all other types get it in single
-                    ' quotes. For example, a value of 10 gives "Price = 10" or "Name = '10'".
+                    ' quotes, with each quote in it doubled. For example, a value of 10 gives
+                    ' "Price = 10" or "Name = '10'", and O'Neil gives "Name = 'O''Neil'".
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " = " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " = '" & Me.txtFilterValue.Text & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " = '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
                     End If
                 Case "と等しくない"
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " <> " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " <> '" & Me.txtFilterValue.Text & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " <> '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
                     End If
                 Case "より大きい"
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " > " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " > '" & Me.txtFilterValue.Text & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " > '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
                     End If
                 Case "以上"
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " >= " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " >= '" & Me.txtFilterValue.Text & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " >= '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
                     End If
                 Case "より小さい"
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " < " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " < '" & Me.txtFilterValue.Text & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " < '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
                     End If
                 Case "以下"
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " <= " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " <= '" & Me.txtFilterValue.Text & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " <= '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
                     End If
                 Case "で始まる"
                     ' Only string columns offer this operator, so for other types the filter text
@@ -157,27 +158,27 @@ Public Class FilterValueDialog
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
                         ' The * is the wildcard. For example, a value of "ab" gives "Name LIKE
                         ' 'ab*'".
-                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '" & Me.txtFilterValue.Text & "*'"
+                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '" & Replace(Me.txtFilterValue.Text, "'", "''") & "*'"
                     End If
                 Case "で始まらない"
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
-                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '" & Me.txtFilterValue.Text & "*'"
+                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '" & Replace(Me.txtFilterValue.Text, "'", "''") & "*'"
                     End If
                 Case "で終わる"
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
-                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '*" & Me.txtFilterValue.Text & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '*" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
                     End If
                 Case "で終わらない"
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
-                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '*" & Me.txtFilterValue.Text & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '*" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
                     End If
                 Case "を含む"
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
-                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '*" & Me.txtFilterValue.Text & "*'"
+                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '*" & Replace(Me.txtFilterValue.Text, "'", "''") & "*'"
                     End If
                 Case "を含まない"
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
-                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '*" & Me.txtFilterValue.Text & "*'"
+                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '*" & Replace(Me.txtFilterValue.Text, "'", "''") & "*'"
                     End If
                 Case "NULL"
                     Me.txtFilterString.Text = Me.ColumnName & " IS NULL"

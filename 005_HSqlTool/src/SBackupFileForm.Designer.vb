@@ -70,7 +70,7 @@ Partial Class SBackupFileForm
     	'
     	'btnBackupPath
     	'
-    	Me.btnBackupPath.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right),System.Windows.Forms.AnchorStyles)
+    	Me.btnBackupPath.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right),System.Windows.Forms.AnchorStyles)
     	Me.btnBackupPath.Location = New System.Drawing.Point(444, 36)
     	Me.btnBackupPath.Name = "btnBackupPath"
     	Me.btnBackupPath.TabIndex = 4

@@ -11,16 +11,16 @@ Public Class SBackupFileForm
 
         Dim path As String
         Try
-            ' An empty or malformed path makes GetDirectoryName throw, so the browse silently does
-            ' nothing.
+            ' An empty path starts the dialog with no folder; a malformed one makes
+            ' GetDirectoryName throw, and the error is shown.
             path = Jaltazo.Forms.Dialog.HDialog.SaveFile(txtBackupPath.Text, _
-                                    System.IO.Path.GetDirectoryName(txtBackupPath.Text), "LZH", "LZH", "")
+                                    If(txtBackupPath.Text = "", "", System.IO.Path.GetDirectoryName(txtBackupPath.Text)), "LZH", "LZH", "")
             ' An empty result keeps the current text.
             If path <> "" Then
                 txtBackupPath.Text = path
             End If
         Catch ex As Exception
-            Exit Sub
+            ErrorDialog.MessageError(ex)
         End Try
     End Sub
 

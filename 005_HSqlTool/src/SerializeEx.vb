@@ -19,9 +19,11 @@ Imports System.Text
             IO.File.Delete(FilePath)
         Catch ex As Exception
             ErrorDialog.MessageError(ex)
+            Return False
         End Try
 
-        Return True
+        ' A file that could not be decrypted or read back has shown its error and gives Nothing.
+        Return obj IsNot Nothing
 
     End Function
 
@@ -38,13 +40,15 @@ Imports System.Text
     End Sub
 
     Public Shared Function LoadFromBinaryFile(ByVal path As String) As Object
+        Dim fs As FileStream = Nothing
         Try
-            Dim fs As New FileStream(path, FileMode.Open, FileAccess.Read)
+            fs = New FileStream(path, FileMode.Open, FileAccess.Read)
             Dim bf As New BinaryFormatter
             Dim obj As Object = bf.Deserialize(fs)
             fs.Close()
             Return obj
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
             ErrorDialog.MessageError(ex)
         End Try
         Return Nothing
@@ -65,7 +69,7 @@ Imports System.Text
         Try
             '元のファイルを読み込む
             Dim fs As New FileStream(inputName, FileMode.Open, FileAccess.Read)
-            Dim data(CInt(fs.Length)) As Byte
+            Dim data(CInt(fs.Length) - 1) As Byte
             fs.Read(data, 0, data.Length)
             fs.Close()
             'DESCryptoServiceProviderオブジェクトの作成
@@ -105,16 +109,13 @@ Imports System.Text
             Dim dec As ICryptoTransform = des.CreateDecryptor()
             'CryptStreamオブジェクト
             Dim cs As New CryptoStream(fs, dec, CryptoStreamMode.Read)
-            '出力ファイル
-            Dim outFs As New System.IO.StreamWriter(outputName, False, System.Text.Encoding.GetEncoding("sjis"))
-
-            Dim r As System.IO.StreamReader = New System.IO.StreamReader(cs, System.Text.Encoding.GetEncoding("sjis"))
+            '出力ファイル (the decrypted bytes are the serializer's binary output and are copied as they are)
+            Dim outFs As New FileStream(outputName, FileMode.Create, FileAccess.Write)
             'データを最後まで読み取る
 
-            outFs.Write(r.ReadToEnd())
+            cs.CopyTo(outFs)
             outFs.Flush()
             'リソース解放
-            r.Close()
             outFs.Close()
             cs.Close()
             fs.Close()

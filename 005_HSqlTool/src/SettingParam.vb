@@ -33,18 +33,22 @@ Imports Jaltazo.Parameter
     End Sub
 
     ''' <summary>
-    ''' LoginMode 1 gives Windows login. Instance "SV1" and database "master" give "integrated
-    ''' security=SSPI;data source=SV1;persist security info=False;Pooling=false;initial
-    ''' catalog=master". Any other mode appends Password and User ID.
+    ''' LoginMode 1 gives Windows login: instance "SV1" and database "master" give integrated
+    ''' security, data source SV1, persist security info False, Pooling false and initial catalog
+    ''' master. Any other mode adds Password and User ID. The builder quotes each value, so a ";"
+    ''' or "key=value" in a name or password stays part of that value.
     ''' </summary>
     Public Function CreateConnectionString(ByVal param As Jaltazo.Parameter.HDatabase) As String
-        Dim rReturn As String
+        Dim rReturn As SqlClient.SqlConnectionStringBuilder
         If param.LoginMode = 1 Then
-            rReturn = SQL_CONNECTIONSTRING1 & param.InstanceName & SQL_CONNECTIONSTRING2 & param.DatabaseName
+            rReturn = New SqlClient.SqlConnectionStringBuilder(SQL_CONNECTIONSTRING1 & SQL_CONNECTIONSTRING2)
         Else
-            rReturn = SQL_CONNECTIONSTRING1_SQL & param.InstanceName & SQL_CONNECTIONSTRING2 & param.DatabaseName & ";"
-            rReturn = rReturn & "Password=" & param.Password & ";User ID=" & param.UserID
+            rReturn = New SqlClient.SqlConnectionStringBuilder(SQL_CONNECTIONSTRING1_SQL & SQL_CONNECTIONSTRING2)
+            rReturn.Password = param.Password
+            rReturn.UserID = param.UserID
         End If
-        Return rReturn
+        rReturn.DataSource = param.InstanceName
+        rReturn.InitialCatalog = param.DatabaseName
+        Return rReturn.ConnectionString
     End Function
 End Class

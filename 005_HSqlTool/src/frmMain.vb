@@ -753,7 +753,6 @@ Public Class frmMain
                         blnAddSep = True
                         cmnDb.MenuItems.Clear()
                         cmnDb.MenuItems.Add(mnuDbAddInstance)
-                        Me.cmnDb.Show(tv, pSelect)
                     End If
                     If tn.Type = TreeNodeDB.Types.ServerInstance Then
                         blnAddSep = True
@@ -879,8 +878,8 @@ Public Class frmMain
         Dim Frm As AddInstanceDialog
         Try
             Frm = New AddInstanceDialog
-            ' The list is treated as full when the last of the ten slots is enabled.
-            If SetPrm.Instance(9).Enable Then
+            ' The list is treated as full when none of the ten slots is free.
+            If Array.FindIndex(SetPrm.Instance, 0, 10, Function(p) Not p.Enable) = -1 Then
                 HDialog.MessageOK("登録可能なインスタンス数は" & 10 & "までです。", "")
                 Exit Sub
             End If
@@ -961,13 +960,14 @@ Public Class frmMain
 
     Private Sub GetSchema(ByVal cn As SqlConnection, ByVal tablename As String, ByRef schema As DataTable)
         Try
-            ' Columns are joined to systypes on xtype, matched by table name passed as a
-            ' parameter, and returned in column order. length is syscolumns.length.
+            ' Columns are joined to systypes on xusertype, which names one type each (several
+            ' types share an xtype), matched by table name passed as a parameter, and returned
+            ' in column order. length is syscolumns.length.
             Dim cmdText As String = "SELECT          TOP 100 PERCENT dbo.syscolumns.name AS fieldname, " & _
                 "                       dbo.systypes.name AS type," & _
                 " dbo.syscolumns.length AS length " & _
                 " FROM            dbo.syscolumns INNER JOIN" & _
-                "                       dbo.systypes ON dbo.syscolumns.xtype = dbo.systypes.xtype INNER JOIN" & _
+                "                       dbo.systypes ON dbo.syscolumns.xusertype = dbo.systypes.xusertype INNER JOIN" & _
                 "                       dbo.sysobjects ON dbo.syscolumns.id = dbo.sysobjects.id" & _
                 " WHERE           (dbo.sysobjects.name = @tablename)" & _
                 " ORDER BY     dbo.syscolumns.colorder "
@@ -1146,6 +1146,8 @@ Public Class frmMain
                 cmd.Transaction = tran
                 cmd.ExecuteNonQuery()
                 tran.Commit()
+                ' Committed: an error while the tree reloads has nothing to roll back.
+                tran = Nothing
                 ' The database node, two levels up, is reloaded through its own connection, which
                 ' clears and rebuilds its folders.
                 Dim dbNode As TreeNode = tn.Parent.Parent
@@ -1215,8 +1217,11 @@ Public Class frmMain
         Dim tn As TreeNodeDB
         tn = CType(tv.SelectedNode, TreeNodeDB)
         ' Refresh reloads the parent. On a database node, for example, it rebuilds the instance's
-        ' database list.
+        ' database list; a table, view, procedure or function sits in a folder that has no action,
+        ' so its database is reloaded. The root has no parent and nothing to reload.
+        If tn.Parent Is Nothing Then Exit Sub
         tv.SelectedNode = tv.SelectedNode.Parent
+        If tn.Type >= TreeNodeDB.Types.Table AndAlso tn.Type <= TreeNodeDB.Types.UserFunction Then tv.SelectedNode = tv.SelectedNode.Parent
         TreeMenu_DoubleClick(tv.SelectedNode, New EventArgs)
     End Sub
 
@@ -1235,7 +1240,7 @@ Public Class frmMain
             Application.DoEvents()
 
             OpenDB(tn, tn.DatabaseName, cn)
-            Dim dta As Object = New SqlDataAdapter("SELECT * FROM " & QuoteName(tn.Text), cn)
+            Dim dta As Object = New SqlDataAdapter("EXEC " & QuoteName(tn.Text), cn)
 
             Dim tbl As New DataTable(tn.Text)
 

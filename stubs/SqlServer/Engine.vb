@@ -12,11 +12,12 @@ Public Class Engine
     Private _InTransaction As Boolean
     Private Const Opts As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
 
-    ' SQL Server type names with their xtype and length, as systypes lists them.
+    ' SQL Server type names with their xtype and length, as systypes lists them; sysname, a user
+    ' type, shares nvarchar's xtype and has its own xusertype (the others' xusertype is their xtype).
     Private Shared ReadOnly Types As String() = {"bigint 127 8", "binary 173 8000", "bit 104 1", "char 175 8000", "datetime 61 8",
         "decimal 106 17", "float 62 8", "image 34 16", "int 56 4", "money 60 8", "nchar 239 8000", "ntext 99 16", "numeric 108 17",
         "nvarchar 231 8000", "real 59 4", "smalldatetime 58 4", "smallint 52 2", "smallmoney 122 4", "text 35 16", "tinyint 48 1",
-        "uniqueidentifier 36 16", "varbinary 165 8000", "varchar 167 8000"}
+        "uniqueidentifier 36 16", "varbinary 165 8000", "varchar 167 8000", "sysname 231 256 256"}
 
     Public Sub New(ByVal session As Session)
         _Session = session
@@ -29,10 +30,10 @@ Public Class Engine
         Exec("CREATE TABLE IF NOT EXISTS __extprops(tablename TEXT, columnname TEXT, name TEXT, value TEXT)")
         Exec("ATTACH DATABASE @f AS cat", "@f", Program.Catalog.MasterFile)
         Exec("CREATE TEMP VIEW sysdatabases AS SELECT name, filename, rowid AS dbid FROM cat.__databases")
-        Exec("CREATE TEMP TABLE systypes(name TEXT, xtype INT, length INT)")
+        Exec("CREATE TEMP TABLE systypes(name TEXT, xtype INT, length INT, xusertype INT)")
         For Each t As String In Types
             Dim p() As String = t.Split(" "c)
-            Exec("INSERT INTO temp.systypes VALUES (@n, @x, @l)", "@n", p(0), "@x", CInt(p(1)), "@l", CInt(p(2)))
+            Exec("INSERT INTO temp.systypes VALUES (@n, @x, @l, @u)", "@n", p(0), "@x", CInt(p(1)), "@l", CInt(p(2)), "@u", CInt(If(p.Length = 4, p(3), p(1))))
         Next
         Exec("CREATE TEMP VIEW sysobjects AS " &
              "SELECT name, rowid AS id, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS xtype, 1 AS uid, " &
@@ -41,6 +42,7 @@ Public Class Engine
              "UNION ALL SELECT name, 1000000 + rowid, type, 1, type, 0 FROM main.__routines")
         Exec("CREATE TEMP VIEW syscolumns AS SELECT m.rowid AS id, p.name AS name, p.cid + 1 AS colorder, " &
              "COALESCE((SELECT t.xtype FROM temp.systypes t WHERE lower(p.type) LIKE t.name || '%' ORDER BY length(t.name) DESC LIMIT 1), 231) AS xtype, " &
+             "COALESCE((SELECT t.xusertype FROM temp.systypes t WHERE lower(p.type) LIKE t.name || '%' ORDER BY length(t.name) DESC LIMIT 1), 231) AS xusertype, " &
              "CASE WHEN instr(p.type, '(') > 0 THEN CAST(substr(p.type, instr(p.type, '(') + 1) AS INTEGER) * (CASE WHEN lower(p.type) LIKE 'n%char%' THEN 2 ELSE 1 END) " &
              "ELSE COALESCE((SELECT t.length FROM temp.systypes t WHERE lower(p.type) LIKE t.name || '%' ORDER BY length(t.name) DESC LIMIT 1), 0) END AS length " &
              "FROM main.sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type IN ('table', 'view')")

@@ -54,6 +54,16 @@ Public Class BackupTests
             Assert.Contains("ログイン名:sa", seen.Last())
         End Using
         Assert.Empty(IO.Directory.GetFiles(BackupFolder, "*.lzh"))
+        ' A backup the server refuses (the database is gone) reports no completion.
+        Dim db As TreeNode = Child(frm.tv.Nodes(0).Nodes(0), "Sales")
+        Server.Execute("master", "DROP DATABASE [Sales]")
+        Using answerer As New DialogAnswerer(DialogResult.OK, Sub(f)
+                                                                  If TypeOf f Is HSqlTool.SBackupFolderForm Then CType(f, HSqlTool.SBackupFolderForm).btnOk.PerformClick()
+                                                              End Sub)
+            Choose(frm, db, frm.mnuDbBackup)
+            Assert.Contains("does not exist", answerer.Seen.Last())
+        End Using
+        Assert.Empty(IO.Directory.GetFileSystemEntries(BackupFolder))
     End Sub
 
     <Fact>

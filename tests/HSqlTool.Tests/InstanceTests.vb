@@ -57,6 +57,14 @@ Public Class InstanceTests
         Assert.False(HSqlTool.mdlMain.SetPrm.Instance(0).Enable)
         Assert.True(HSqlTool.mdlMain.SetPrm.Instance(1).Enable)
         Assert.False(HSqlTool.mdlMain.SetPrm.Instance(2).Enable)
+        ' With the last slot taken but earlier ones free, adding is not refused as full.
+        For i As Integer = 3 To 9
+            HSqlTool.mdlMain.SetPrm.Instance(i).Enable = True
+        Next
+        Using answerer As New DialogAnswerer(DialogResult.Cancel)
+            Choose(frm, frm.tv.Nodes(0), frm.mnuDbAddInstance)
+            Assert.DoesNotContain(answerer.Seen, Function(t) t.Contains("登録可能なインスタンス数"))
+        End Using
     End Sub
 
     <Fact>
@@ -67,6 +75,13 @@ Public Class InstanceTests
         Server.Execute("master", "CREATE DATABASE [Added]")
         Choose(frm, Child(instance, "master"), frm.mnuRefresh)
         Assert.Equal({"Added", "master"}, Names(instance))
+        ' On a table its database is reloaded; the root has nothing above it to reload.
+        Server.CreateSales()
+        Dim sales As TreeNode = OpenDatabase(frm, "Sales")
+        Server.Execute("Sales", "CREATE TABLE AddedTable (id int)")
+        Choose(frm, sales.Nodes(0).Nodes(0), frm.mnuRefresh)
+        Assert.Contains("AddedTable", Names(sales.Nodes(0)))
+        Choose(frm, frm.tv.Nodes(0), frm.mnuRefresh)
     End Sub
 
     <Fact>

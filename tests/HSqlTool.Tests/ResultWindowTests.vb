@@ -45,13 +45,17 @@ Public Class ResultWindowTests
 
     <Fact>
     Public Sub SaveTableAsShiftJisCsv_FromTheExportFolder()
+        ' A comma or quote in a text is quoted; 64-bit integers and bits are written.
+        Server.Execute("Sales", "ALTER TABLE Customer ADD points bigint")
+        Server.Execute("Sales", "ALTER TABLE Customer ADD vip bit")
+        Server.Execute("Sales", "UPDATE Customer SET points = 5000000000, vip = 1, name = N'田中, ""二郎""' WHERE id = 3")
         Dim window As HSqlTool.DisplayTableForm = OpenCustomer()
         Dim startFolder As String = SaveWithF4(window, "Customer.csv")
         Assert.Equal(Jaltazo.HEnvironment.GetEnvironmentFolder(Jaltazo.HEnvironment.FolderTypes.ExportFolder), startFolder)
         Dim lines() As String = IO.File.ReadAllLines(IO.Path.Combine(Work, "Customer.csv"), Encoding.GetEncoding(932))
-        Assert.Equal({"1,山田," & 12.5D.ToString("0.0000") & "," & New DateTime(2020, 1, 2, 3, 4, 5).ToString(),
-                      "2,," & 3D.ToString("0.0000") & ",",
-                      "3,田中," & 7D.ToString("0.0000") & "," & New DateTime(2021, 5, 6).ToString()}, lines)
+        Assert.Equal({"1,山田," & 12.5D.ToString("0.0000") & "," & New DateTime(2020, 1, 2, 3, 4, 5).ToString() & ",,",
+                      "2,," & 3D.ToString("0.0000") & ",,,",
+                      "3,""田中, """"二郎""""""," & 7D.ToString("0.0000") & "," & New DateTime(2021, 5, 6).ToString() & ",5000000000,True"}, lines)
     End Sub
 
     <Fact>
@@ -60,19 +64,19 @@ Public Class ResultWindowTests
         Dim view As DataView = window.ds.Tables(0).DefaultView
         window.GridView.CurrentCell = New DataGridCell(0, 1)
         window.mnuFilterSelect.PerformClick()
-        Assert.Equal("name='山田'", view.RowFilter)
-        Assert.Equal("行数 = 1 / 3    フィルタ：name='山田' ", window.StatusBar.Text)
+        Assert.Equal("[name]='山田'", view.RowFilter)
+        Assert.Equal("行数 = 1 / 3    フィルタ：[name]='山田' ", window.StatusBar.Text)
         window.mnuUnAllFilter.PerformClick()
         Assert.Equal("行数 = 3 / 3    ", window.StatusBar.Text)
 
         window.GridView.CurrentCell = New DataGridCell(2, 1)
         window.mnuFilterNotSelect.PerformClick()
-        Assert.Equal("name<>'田中'", view.RowFilter)
+        Assert.Equal("[name]<>'田中'", view.RowFilter)
         Assert.Equal(1, view.Count)
 
         Using New DialogAnswerer(DialogResult.Cancel, Sub(f)
                                                           Dim dlg As HSqlTool.SetRowFilterDialog = CType(f, HSqlTool.SetRowFilterDialog)
-                                                          Assert.Equal("name<>'田中'", dlg.txtFilterValue.Text)
+                                                          Assert.Equal("[name]<>'田中'", dlg.txtFilterValue.Text)
                                                           dlg.txtFilterValue.Text = "id >= 2"
                                                           dlg.btnOk.PerformClick()
                                                       End Sub)
@@ -80,26 +84,34 @@ Public Class ResultWindowTests
         End Using
         Assert.Equal("id >= 2", view.RowFilter)
         Assert.Equal(2, view.Count)
+
+        ' A NULL cell picks the NULL rows, and a filter with OR is kept whole.
+        view.RowFilter = "id = 1 OR id = 2"
+        window.GridView.CurrentCell = New DataGridCell(1, 1)
+        window.mnuFilterSelect.PerformClick()
+        Assert.Equal("(id = 1 OR id = 2) AND [name] IS NULL", view.RowFilter)
+        Assert.Equal({2}, view.Cast(Of DataRowView).Select(Function(r) CInt(r("id"))).ToArray())
     End Sub
 
     <Theory>
-    <InlineData(1, "と等しい", "田中", "name = '田中'", 1)>
-    <InlineData(1, "と等しくない", "田中", "name <> '田中'", 1)>
-    <InlineData(1, "で始まる", "山", "name LIKE '山*'", 1)>
-    <InlineData(1, "で始まらない", "山", "name NOT LIKE '山*'", 1)>
-    <InlineData(1, "で終わる", "中", "name LIKE '*中'", 1)>
-    <InlineData(1, "で終わらない", "中", "name NOT LIKE '*中'", 1)>
-    <InlineData(1, "を含む", "田", "name LIKE '*田*'", 2)>
-    <InlineData(1, "を含まない", "山", "name NOT LIKE '*山*'", 1)>
-    <InlineData(1, "NULL", "", "name IS NULL", 1)>
-    <InlineData(1, "NULL以外", "", "name NOT IS NULL", 2)>
-    <InlineData(1, "空白またはNULL", "", "name IS NULL OR name = ''", 1)>
-    <InlineData(1, "空白またはNULL以外", "", "name NOT IS NULL AND name <> ''", 2)>
-    <InlineData(2, "より大きい", "5", "price > 5", 2)>
-    <InlineData(2, "以上", "7", "price >= 7", 2)>
-    <InlineData(2, "より小さい", "7", "price < 7", 1)>
-    <InlineData(2, "以下", "7", "price <= 7", 2)>
-    <InlineData(3, "より大きい", "2021/01/01", "born > '2021/01/01'", 1)>
+    <InlineData(1, "と等しい", "田中", "[name] = '田中'", 1)>
+    <InlineData(1, "と等しくない", "田中", "[name] <> '田中'", 1)>
+    <InlineData(1, "で始まる", "山", "[name] LIKE '山*'", 1)>
+    <InlineData(1, "で始まらない", "山", "[name] NOT LIKE '山*'", 1)>
+    <InlineData(1, "で終わる", "中", "[name] LIKE '*中'", 1)>
+    <InlineData(1, "で終わらない", "中", "[name] NOT LIKE '*中'", 1)>
+    <InlineData(1, "を含む", "田", "[name] LIKE '*田*'", 2)>
+    <InlineData(1, "を含まない", "山", "[name] NOT LIKE '*山*'", 1)>
+    <InlineData(1, "NULL", "", "[name] IS NULL", 1)>
+    <InlineData(1, "NULL以外", "", "[name] NOT IS NULL", 2)>
+    <InlineData(1, "空白またはNULL", "", "[name] IS NULL OR [name] = ''", 1)>
+    <InlineData(1, "空白またはNULL以外", "", "[name] NOT IS NULL AND [name] <> ''", 2)>
+    <InlineData(2, "より大きい", "5", "[price] > 5", 2)>
+    <InlineData(2, "以上", "7", "[price] >= 7", 2)>
+    <InlineData(2, "より小さい", "7", "[price] < 7", 1)>
+    <InlineData(2, "以下", "7", "[price] <= 7", 2)>
+    <InlineData(3, "より大きい", "2021/01/01", "[born] > '2021/01/01'", 1)>
+    <InlineData(1, "と等しい", "O'Neil", "[name] = 'O''Neil'", 0)>
     Public Sub FilterValueDialog_EveryOperator(ByVal column As Integer, ByVal op As String, ByVal value As String, ByVal filter As String, ByVal rows As Integer)
         Dim window As HSqlTool.DisplayTableForm = OpenCustomer()
         window.GridView.CurrentCell = New DataGridCell(0, column)

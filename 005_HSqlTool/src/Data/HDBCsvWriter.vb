@@ -88,8 +88,8 @@ Public Class HDBCsvWriter
 
             DoneRecord = 0
 
-            'レコード数を取得
-            MaxRecord = TableName.Rows.Count
+            'レコード数を取得 (the rows of the view, which are the ones written)
+            MaxRecord = TableName.DefaultView.Count
 
             Me.ProgressValue = 0
 
@@ -122,6 +122,7 @@ Public Class HDBCsvWriter
                 End If
 
             Next
+            Return DoneRecord
 
         Catch ex As Exception
             Call Jaltazo.Forms.Dialog.HDialog.MessageError(ex)
@@ -159,6 +160,10 @@ Public Class HDBCsvWriter
                         If TrimAll Then
                             rtv = RTrim(rtv)
                         End If
+                        ' A text holding a comma, quote or line break is quoted, its quotes doubled.
+                        If rtv.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+                            rtv = """" & rtv.Replace("""", """""") & """"
+                        End If
                     Case Type.GetType("System.DateTime")
                         ' Dates and numbers use the current culture's format.
                         rtv = CType(obj, Date).ToString
@@ -169,14 +174,15 @@ Public Class HDBCsvWriter
                         _double = CType(obj, Double)
                         rtv = _double.ToString
                     Case Type.GetType("System.Single")
-                        _double = CType(obj, Double)
-                        rtv = _double.ToString
+                        rtv = CType(obj, Single).ToString
                     Case Type.GetType("System.Int32")
                         _int32 = CType(obj, Int32)
                         rtv = _int32.ToString
                     Case Type.GetType("System.Int16")
                         _int32 = CType(obj, Int32)
                         rtv = _int32.ToString
+                    Case Type.GetType("System.Int64"), Type.GetType("System.Boolean")
+                        rtv = obj.ToString
                     ' Byte arrays, and any type not listed here, are written as an empty string.
                     Case Type.GetType("System.Byte[]")
                     Case Type.GetType("System.Byte")
