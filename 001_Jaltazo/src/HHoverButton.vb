@@ -182,9 +182,8 @@ Imports System.ComponentModel
                 End If
 
             Else
-                ' When an image is shown while disabled, ImageDisabled must also be set, because
-                ' DrawImage rejects Nothing.
-                e.Graphics.DrawImage(_ImageDisabled, 0, 0, Me.Width, Me.Height)
+                ' Without ImageDisabled the normal image is drawn.
+                e.Graphics.DrawImage(If(_ImageDisabled, _Image), 0, 0, Me.Width, Me.Height)
             End If
 
         Else
@@ -240,8 +239,10 @@ Imports System.ComponentModel
         ' The black shadow is drawn first, 2 pixels down and right of the text. When pressed, the
         ' shadow lands at (8, 6) and the text at (6, 4). Drawing the shadow second would cover the
         ' text.
-        e.Graphics.DrawString(DrawString, Me.Font, New SolidBrush(DrawStringBackColor), pntPointer.X + 2, pntPointer.Y + 2)
-        e.Graphics.DrawString(DrawString, Me.Font, New SolidBrush(DrawStringForeColor), pntPointer.X, pntPointer.Y)
+        Using BackBrush As New SolidBrush(DrawStringBackColor), ForeBrush As New SolidBrush(DrawStringForeColor)
+            e.Graphics.DrawString(DrawString, Me.Font, BackBrush, pntPointer.X + 2, pntPointer.Y + 2)
+            e.Graphics.DrawString(DrawString, Me.Font, ForeBrush, pntPointer.X, pntPointer.Y)
+        End Using
 
 
     End Sub
@@ -326,7 +327,8 @@ Imports System.ComponentModel
             e.Graphics.DrawLine(pPenBackColor, 1, Me.Height - 5, Me.Width - 3, Me.Height - 5)
 
         End If
-
+        pPenForeColor.Dispose()
+        pPenBackColor.Dispose()
 
     End Sub
 

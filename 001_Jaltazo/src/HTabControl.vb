@@ -27,11 +27,11 @@ Imports System.Drawing.Drawing2D
         Dim sf As New StringFormat()
         Dim br As Brush = New SolidBrush(Color.Black)
         Dim g As Graphics
-        ' The parent must have a BackgroundImage, because a TextureBrush cannot be built from
-        ' Nothing.
+        ' A TextureBrush cannot be built from Nothing, so a parent without a BackgroundImage gives
+        ' its BackColor.
         Dim img As Image = Parent.BackgroundImage
         Dim ShadowBrush As Brush
-        Dim BackBrush As Brush = New TextureBrush(img)
+        Dim BackBrush As Brush = If(img Is Nothing, CType(New SolidBrush(Parent.BackColor), Brush), New TextureBrush(img))
 
         'CreateGraphics を使ってはいけない
         g = e.Graphics
@@ -69,6 +69,9 @@ Imports System.Drawing.Drawing2D
 
         '不要となった Graphics (ハンドルから作ったもの) を後始末する。
         If g IsNot e.Graphics Then g.Dispose()
+        sf.Dispose()
+        br.Dispose()
+        BackBrush.Dispose()
 
     End Sub
 

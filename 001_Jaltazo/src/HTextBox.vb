@@ -135,6 +135,7 @@ Public Class HTextBox
         sz0 = g.MeasureString(s0, Me.Font)
         sz1 = g.MeasureString(s1, Me.Font)
         Me.Size = New Size(CType((sz0.Width + sz1.Width), Integer), Me.Height)
+        g.Dispose()
 
         Me.Invalidate()
 

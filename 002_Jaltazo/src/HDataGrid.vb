@@ -55,9 +55,10 @@ Public Class HDataGrid
 
     Public Sub SetCurrentCell(ByVal rowNum As Integer, Optional ByVal colNum As Integer = 0)
         ' Scrolls by calling the grid's vertical scroll handler with rowNum as the new scroll
-        ' value.
+        ' value, then makes that row and column the current cell.
         Dim se As New ScrollEventArgs(ScrollEventType.LargeIncrement, rowNum)
         GridVScrolled(Me, se)
+        CurrentCell = New DataGridCell(rowNum, colNum)
     End Sub
 
     Public Sub VScrolled(ByVal rowNum As Integer)
@@ -170,11 +171,12 @@ Public Class HDataGrid
             NewCol = StartCol + 1
             NewRow = StartRow
 
-            ' Tries at most VisibleColumnCount columns, so a row with no stop columns cannot loop
-            ' forever. Passing the last column wraps to column 0 of the next row. For example,
-            ' with 5 columns, moving on from column 4 goes to column 0 of the next row.
-            For i As Integer = 0 To VisibleColumnCount - 1
-                If NewCol > VisibleColumnCount - 1 Then
+            ' Tries at most as many columns as the style has, so a row with no stop columns cannot
+            ' loop forever. Passing the last column, on screen or not, wraps to column 0 of the next
+            ' row. For example, with 5 columns, moving on from column 4 goes to column 0 of the
+            ' next row.
+            For i As Integer = 0 To TableStyles(0).GridColumnStyles.Count - 1
+                If NewCol > TableStyles(0).GridColumnStyles.Count - 1 Then
                     NewCol = 0
                     NewRow += 1
                 End If
@@ -214,7 +216,7 @@ Public Class HDataGrid
 
     ''' <summary>
     ''' StopTwice is not applied when moving backward. Going back from the first column wraps to the
-    ''' last visible column of the previous row.
+    ''' last column of the previous row.
     ''' </summary>
     Private Sub TabPrevious()
         Dim StartCol As Integer = CurrentCell.ColumnNumber
@@ -226,9 +228,9 @@ Public Class HDataGrid
             NewCol = StartCol - 1
             NewRow = StartRow
 
-            For i As Integer = 0 To VisibleColumnCount - 1
+            For i As Integer = 0 To TableStyles(0).GridColumnStyles.Count - 1
                 If NewCol < 0 Then
-                    NewCol = VisibleColumnCount - 1
+                    NewCol = TableStyles(0).GridColumnStyles.Count - 1
                     NewRow -= 1
                 End If
 

@@ -158,10 +158,10 @@ Public Class HDataGridButtonColumn
      ByVal rowNum As Integer, _
      ByVal alignToRight As Boolean)
 
-        ' The shorter overloads pass Brushes.Black as the back brush, and the full overload fills
+        ' The shorter overloads pass Brushes.White as the back brush, and the full overload fills
         ' the cell with it.
-        Paint(g, bounds, source, rowNum, Brushes.Black, _
-          Brushes.White, alignToRight)
+        Paint(g, bounds, source, rowNum, Brushes.White, _
+          Brushes.Black, alignToRight)
 
     End Sub
     Private _margin As PointF

@@ -94,6 +94,8 @@ Public Class HDataGridTextBoxColumn
         Set(ByVal Value As ColumnTypes)
             _ColumnType = Value
             SetColumnDesign()
+            ' The preset's colour setters switch to Custom; the chosen preset is kept.
+            _ColumnType = Value
         End Set
     End Property
 
@@ -188,6 +190,9 @@ Public Class HDataGridTextBoxColumn
             Dim rectLayoutArea As New RectangleF(bounds.X, bounds.Y, bounds.Width, bounds.Height)
             rectLayoutArea.Inflate(-_margin.X, -_margin.Y)
             g.DrawString(Data, TextBox.Font, bshForeColor, rectLayoutArea, sf)
+            bshForeColor.Dispose()
+            bshBackColor.Dispose()
+            sf.Dispose()
         Catch ex As Exception
             Forms.Dialog.HDialog.MessageError(ex)
         End Try
@@ -225,11 +230,11 @@ Public Class HDataGridTextBoxColumn
                     End If
                 ElseIf T Is Type.GetType("System.Single") Then
                     If Format <> "" Then
-                        ' A Single is widened to Double before it is formatted, so without a
-                        ' Format, 0.1F shows as 0.100000001490116.
+                        ' A Single is widened to Double before it is formatted; without a Format
+                        ' it shows as the Single it is, so 0.1F shows as 0.1.
                         result = Strings.Format(CDbl(obj), Format)
                     Else
-                        result = CDbl(obj).ToString
+                        result = CSng(obj).ToString
                     End If
                 ElseIf T Is Type.GetType("System.Int64") Then
                     result = CLng(obj).ToString

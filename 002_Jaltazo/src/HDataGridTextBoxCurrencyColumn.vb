@@ -2,7 +2,8 @@ Imports Jaltazo.Forms
 Imports Jaltazo.Forms.Dialog
 
 ''' <summary>
-''' Draws a numeric cell right-aligned with thousands grouping, in red when the value is below zero.
+''' Draws a numeric cell right-aligned with thousands grouping, in red when the value is below zero
+''' and EnableRedInk is on.
 ''' </summary>
 Public Class HDataGridTextBoxCurrencyColumn
     Inherits HDataGridTextBoxColumn
@@ -64,11 +65,11 @@ Public Class HDataGridTextBoxCurrencyColumn
 
             Dim Data As String = ""
             ' A value that CDec cannot convert, including a non-numeric NullText, throws here, and
-            ' the empty Catch leaves the cell unpainted.
+            ' the Catch paints the cell as plain text.
             Dim NumVal As Decimal = CDec(ColValue)
-            ' No decimal places are shown, so the value is rounded. For example, 1234567.89 shows
-            ' as 1,234,568 and -1500 as -1,500.
-            Data = Strings.Format(NumVal, "###,###,##0")
+            ' DecimalPlace places are shown. For example, with 2, 1234567.891 shows as 1,234,567.89
+            ' and -1500 as -1,500.00; with 0, as 1,234,568 and -1,500.
+            Data = Strings.Format(NumVal, "###,###,##0" & If(DecimalPlace > 0, "." & New String("0"c, DecimalPlace), ""))
 
             ' Even rows use Backcolor and odd rows use AlternatingBackColor, the same as in the
             ' base column.
@@ -79,7 +80,7 @@ Public Class HDataGridTextBoxCurrencyColumn
             End If
 
             g.FillRectangle(bshBackColor, bounds)
-            If CDec(ColValue) < 0 Then
+            If EnableRedInk AndAlso CDec(ColValue) < 0 Then
                 bshForeColor = New SolidBrush(Color.Red)
             Else
                 bshForeColor = New SolidBrush(TextBox.ForeColor)
@@ -91,8 +92,11 @@ Public Class HDataGridTextBoxCurrencyColumn
             Dim rectLayoutArea As New RectangleF(bounds.X, bounds.Y, bounds.Width, bounds.Height)
             rectLayoutArea.Inflate(-_margin.X, -_margin.Y)
             g.DrawString(Data, TextBox.Font, bshForeColor, rectLayoutArea, sf)
+            bshBackColor.Dispose()
+            bshForeColor.Dispose()
+            sf.Dispose()
         Catch ex As Exception
-
+            MyBase.Paint(g, bounds, source, rowNum, Nothing, Nothing, False)
         End Try
     End Sub
 

@@ -127,14 +127,16 @@ Public Class HSerialize
     ''' </remarks>
     Public Shared Function Serialize(ByVal HClass As Object, ByVal FileName As String) As Object
 
+        Dim st As StreamWriter = Nothing
         Try
             Dim SettingFolder As String = Jaltazo.HEnvironment.GetSettingFolder()
             If System.IO.Directory.Exists(SettingFolder) = False Then System.IO.Directory.CreateDirectory(SettingFolder)
-            Dim st As New StreamWriter(SettingFolder + FileName, False, System.Text.Encoding.GetEncoding("Shift_JIS"))
+            st = New StreamWriter(SettingFolder + FileName, False, System.Text.Encoding.GetEncoding("Shift_JIS"))
             Dim sr As New XmlSerializer(HClass.GetType())
             sr.Serialize(st, HClass)
             st.Close()
         Catch ex As Exception
+            If st IsNot Nothing Then st.Close()
             Forms.Dialog.HDialog.MessageError(ex)
         Finally
 
@@ -159,12 +161,14 @@ Public Class HSerialize
         Dim FullFilePath As String = SettingFolder + FileName
         If System.IO.File.Exists(FullFilePath) Then
 
+            Dim st As StreamReader = Nothing
             Try
-                Dim st As New StreamReader(FullFilePath, System.Text.Encoding.GetEncoding("Shift_JIS"))
+                st = New StreamReader(FullFilePath, System.Text.Encoding.GetEncoding("Shift_JIS"))
                 Dim sr As New XmlSerializer(HClass.GetType())
                 HClass = sr.Deserialize(st)
                 st.Close()
             Catch ex As Exception
+                If st IsNot Nothing Then st.Close()
                 Forms.Dialog.HDialog.MessageError(ex)
             End Try
 
@@ -180,9 +184,11 @@ Public Class HSerialize
     ''' <param name="Key">パスワード暗号化key</param>
     Public Shared Function SerializeDB(ByVal HClass As Jaltazo.Parameter.HDatabase, ByVal FileName As String, Optional ByVal Key As String = "hksv") As Object
         Try
-            ' パスワードを暗号化してシリアライズ
-            HClass.Password = EncryptString(HClass.Password, Key)
+            ' パスワードを暗号化してシリアライズ (the caller's object keeps the plain password)
+            Dim lvPassword As String = HClass.Password
+            HClass.Password = EncryptString(lvPassword, Key)
             Serialize(HClass, FileName)
+            HClass.Password = lvPassword
         Catch ex As Exception
             Forms.Dialog.HDialog.MessageError(ex)
         End Try

@@ -64,6 +64,7 @@ Public Class LibraryRuleTests
 
         Dim secret As New Jaltazo.Parameter.HDatabase With {.InstanceName = "SRV", .Password = "秘密pw"}
         HSerialize.SerializeDB(secret, "RuleSecret.xml")
+        Assert.Equal("秘密pw", secret.Password)
         Dim file As String = IO.File.ReadAllText(HEnvironment.GetSettingFolder() & "RuleSecret.xml", Encoding.GetEncoding(932))
         Assert.DoesNotContain("秘密pw", file)
         Dim restored As New Jaltazo.Parameter.HDatabase
@@ -74,6 +75,12 @@ Public Class LibraryRuleTests
         Using New DialogAnswerer()
             Assert.NotEqual("秘密pw", HSerialize.DecryptString(HSerialize.EncryptString("秘密pw", "hksv"), "other"))
         End Using
+
+        ' HSqlTool's encrypted binary options file gives back what was saved.
+        HSqlTool.SerializeEx.SaveFile(New Jaltazo.Parameter.HDatabase With {.InstanceName = "SRV"})
+        Dim options As Object = Nothing
+        Assert.True(HSqlTool.SerializeEx.LoadFile(options))
+        Assert.Equal("SRV", CType(options, Jaltazo.Parameter.HDatabase).InstanceName)
     End Sub
 
     <Fact>
@@ -106,6 +113,14 @@ Public Class LibraryRuleTests
         Assert.Equal("名前 3", read.Rows(2)("name"))
         ' The reader measures against all lines of the file, header included.
         Assert.Equal({17, 33, 50, 67, 83}, progress.ToArray())
+
+        ' A quoted field keeps its comma.
+        IO.File.WriteAllLines(file, {"code,name", "1,""山田, 太郎""", "2,x"}, Encoding.GetEncoding(932))
+        reader = New Jaltazo.Data.HCsvReader(file, True)
+        read = New DataTable
+        reader.ReadAll(read)
+        reader.Close()
+        Assert.Equal({"1", "山田, 太郎", "2", "x"}, read.Rows.Cast(Of DataRow).SelectMany(Function(r) r.ItemArray.Cast(Of String)).ToArray())
 
         ' Without TrimAll, a Guid column is written as its text too.
         Dim ids As New DataTable("ids")

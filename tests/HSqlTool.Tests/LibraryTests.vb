@@ -52,6 +52,8 @@ Public Class LibraryTests
         Assert.Equal({Keys.F4}, pressed.ToArray())
         KeyDown(child, Keys.Shift Or Keys.ShiftKey)
         Assert.Equal(Controls.HFunctionKeyButton.TextTypes.Shift, child.FunctionKey.TextType)
+        ' A key with an image but no disabled image, and no caption, still paints.
+        Render(New Controls.HFunctionKeyButton With {.Image = New Bitmap(8, 8), .Width = 62, .Height = 34})
         KeyDown(child, Keys.F12)
         Assert.True(child.IsDisposed)
     End Sub
@@ -90,7 +92,14 @@ Public Class LibraryTests
     Public Sub Sql_DatabasesViewsTablesAndCommands()
         Using server As New SqlServerStandIn
             Dim param As New Parameter.HDatabase With {.InstanceName = server.InstanceName, .DatabaseName = "master", .LoginMode = 2, .Password = "pw"}
-            Assert.Equal("integrated security=false;data source=" & server.InstanceName & ";persist security info=False;Pooling=false;initial catalog=master;Password=pw;User ID=sa", Jaltazo.Data.HSql.CreateConnectionString(param))
+            Dim built As New SqlConnectionStringBuilder(Jaltazo.Data.HSql.CreateConnectionString(param))
+            Assert.Equal({server.InstanceName, "master", "pw", "sa", "False", "False", "False"}, {built.DataSource, built.InitialCatalog, built.Password, built.UserID, CStr(built.IntegratedSecurity), CStr(built.PersistSecurityInfo), CStr(built.Pooling)})
+            ' A ";" or "key=value" in a value stays part of it, in the library and in HSqlTool.
+            Dim odd As New Parameter.HDatabase With {.InstanceName = "SV1", .DatabaseName = "a;Pooling=true", .LoginMode = 2, .Password = "p;w", .UserID = "sa"}
+            For Each text As String In {Jaltazo.Data.HSql.CreateConnectionString(odd), New HSqlTool.SettingParam().CreateConnectionString(odd)}
+                built = New SqlConnectionStringBuilder(text)
+                Assert.Equal({"a;Pooling=true", "p;w", "False"}, {built.InitialCatalog, built.Password, CStr(built.Pooling)})
+            Next
             Dim cn As New SqlConnection(Jaltazo.Data.HSql.CreateConnectionString(param))
             cn.Open()
             Assert.False(Jaltazo.Data.HSql.ExistDatabase(cn, "Shop"))
@@ -203,6 +212,7 @@ Public Class LibraryTests
         Assert.False(Refused(box.TextBox, "1"c))
         Assert.False(Refused(box.TextBox, "-"c))
         Assert.True(Refused(box.TextBox, "a"c))
+        Assert.False(Refused(box.TextBox, ControlChars.Back))
         box.InputType = InputType.Email
         Assert.True(Refused(box.TextBox, " "c))
         Assert.False(Refused(box.TextBox, "@"c))
@@ -310,6 +320,10 @@ Public Class LibraryTests
         AddHandler button.Click, Sub(s, e) clicks += 1
         button.PerformClick()
         Assert.Equal(1, clicks)
+        ' Disabled with an image but no disabled image, it still paints.
+        button.Image = New Bitmap(8, 8)
+        button.Enabled = False
+        Render(button)
         ' The owner-drawn tabs paint with the background of the form they sit on.
         Dim designed As New Form
         HDesign.FormDesign(designed)
@@ -324,6 +338,13 @@ Public Class LibraryTests
         Assert.Equal(TabDrawMode.OwnerDrawFixed, onDesigned.DrawMode)
         ' Every tab is painted with the same Graphics, so the form stays open.
         Assert.True(designed.Visible AndAlso Not designed.IsDisposed)
+        ' On a form without a background image the tabs take its colour.
+        Dim plain As New Form With {.BackColor = Color.Lime}
+        Dim onPlain As New HTabControl With {.Width = 200, .Height = 100}
+        onPlain.TabPages.Add("一覧")
+        plain.Controls.Add(onPlain)
+        plain.Show()
+        Assert.True(Pixels(Render(onPlain), Color.Lime) > 0)
     End Sub
 
     <Fact>
@@ -349,6 +370,15 @@ Public Class LibraryTests
         grid.CurrentCell = New DataGridCell(0, 0)
         SendCmdKey(grid, Keys.Tab)
         Assert.Equal(2, grid.CurrentCell.ColumnNumber)
+        ' Columns scrolled out of sight are still stepped through, both ways.
+        grid.Width = 150
+        Application.DoEvents()
+        SendCmdKey(grid, Keys.Tab)
+        Assert.Equal(New DataGridCell(0, 3), grid.CurrentCell)
+        grid.CurrentCell = New DataGridCell(1, 0)
+        SendCmdKey(grid, Keys.Shift Or Keys.Tab)
+        Assert.Equal(New DataGridCell(0, 3), grid.CurrentCell)
+        grid.Width = 500
 
         ' The button column's button carries its label and reports a click.
         Dim clicked As Boolean = False
@@ -359,8 +389,13 @@ Public Class LibraryTests
         button.PerformClick()
         Assert.True(clicked, "button click")
 
-        ' A negative amount is drawn in red.
+        ' A negative amount is drawn in red, unless red ink is off.
         Assert.True(Pixels(Render(grid), Color.Red) > 0, "red")
+        CType(style.GridColumnStyles(2), HDataGridTextBoxCurrencyColumn).EnableRedInk = False
+        Assert.Equal(0, Pixels(Render(grid), Color.Red))
+        ' A preset column type is kept.
+        Dim preset As New HDataGridTextBoxColumn With {.ColumnType = HDataGridTextBoxColumn.ColumnTypes.ReadOnly}
+        Assert.Equal(HDataGridTextBoxColumn.ColumnTypes.ReadOnly, preset.ColumnType)
 
         ' Delete on a whole selected row asks first.
         Dim asked As Boolean = False
@@ -391,6 +426,15 @@ Public Class LibraryTests
         Assert.True(Pixels(Render(line), Color.Red) > 50)
         Assert.True(Pixels(Render(rect), Color.Blue) > 50)
         Assert.True(Pixels(Render(ellipse), Color.Lime) > 20)
+        Assert.True(Pixels(Render(rounded), Color.Magenta) > 20)
+        ' With a margin and a corner radius the rounded outline sits evenly inside, and a radius
+        ' of 0 gives square corners.
+        rounded.Margin = 4
+        rounded.CornerRadius = 5
+        Dim b As Bitmap = Render(rounded)
+        Dim xs As List(Of Integer) = Enumerable.Range(0, b.Width).Where(Function(x) Enumerable.Range(0, b.Height).Any(Function(y) b.GetPixel(x, y).ToArgb() = Color.Magenta.ToArgb())).ToList()
+        Assert.InRange(xs.First() - (b.Width - 1 - xs.Last()), -1, 1)
+        rounded.CornerRadius = 0
         Assert.True(Pixels(Render(rounded), Color.Magenta) > 20)
     End Sub
 End Class

@@ -62,6 +62,7 @@ namespace Jaltazo.SelneMex
 			aPath.AddEllipse(new System.Drawing.Rectangle(Convert.ToInt32(System.Math.Round(Margin)), Convert.ToInt32(System.Math.Round(Margin)), Convert.ToInt32(System.Math.Round(Width - (Margin * 2) - 1)), Convert.ToInt32(System.Math.Round(Height - (Margin * 2)- 1))));
 
 			Region = new System.Drawing.Region(aPath);
+			aPath.Dispose();
 		}		
 
 	}

@@ -304,6 +304,7 @@ namespace Jaltazo.SelneMex
 			// Region is rebuilt on every paint, so setting changes take effect on the next
 			// repaint.
 			Region = new System.Drawing.Region(aPath);
+			aPath.Dispose();
 
 		}
 	}

@@ -54,8 +54,9 @@ namespace Jaltazo.SelneMex
 			lGap = Convert.ToSingle(LineWidth / 2.0 + Margin);
 			tGap = Convert.ToSingle(LineWidth / 2.0 + Margin);
 
-			// In this painter rGap and bGap are used as right and bottom coordinates. Width 200
-			// with lGap 3.5 gives 192.
+			// In this painter rGap and bGap are used as right and bottom coordinates of the
+			// shape drawn from 0, 0; the whole path is then moved in by lGap and tGap. Width 200
+			// with lGap 3.5 gives 192, so the shape spans 3.5 to 195.5.
 			rGap = Width - (lGap * 2) - 1;
 			bGap = Height - (tGap * 2) - 1;
 
@@ -68,22 +69,28 @@ namespace Jaltazo.SelneMex
 			aPath.AddLine(Convert.ToSingle(lGap + _CornerRadius), 0f, Convert.ToSingle(rGap - _CornerRadius), 0f);
             // Places the arc box so its right edge lands on rGap.
             rect.Location = new System.Drawing.Point(Convert.ToInt32(System.Math.Round(Convert.ToSingle(rGap - (CORNER * _CornerRadius)))), 0);
-			aPath.AddArc(rect, 270, 90);
+			// A CornerRadius of 0 gives square corners, with no arc.
+			if (_CornerRadius > 0) aPath.AddArc(rect, 270, 90);
 
 			//Right
 			aPath.AddLine(Convert.ToSingle(rGap), Convert.ToSingle(_CornerRadius), Convert.ToSingle(rGap), Convert.ToSingle(bGap - _CornerRadius));
             rect.Location = new System.Drawing.Point(Convert.ToInt32(System.Math.Round(Convert.ToSingle(rGap - (CORNER * _CornerRadius)))), Convert.ToInt32(System.Math.Round(Convert.ToSingle(bGap - (CORNER * _CornerRadius)))));
-			aPath.AddArc(rect, 0, 90);
+			if (_CornerRadius > 0) aPath.AddArc(rect, 0, 90);
 
 			//Bottom
 			aPath.AddLine(Convert.ToSingle(rGap - _CornerRadius), Convert.ToSingle(bGap), Convert.ToSingle(_CornerRadius), Convert.ToSingle(bGap));
             rect.Location = new System.Drawing.Point(0, Convert.ToInt32(System.Math.Round(Convert.ToSingle(bGap - (CORNER * _CornerRadius)))));
-			aPath.AddArc(rect, 90, 90);
+			if (_CornerRadius > 0) aPath.AddArc(rect, 90, 90);
 
 			//Left
 			aPath.AddLine(0f, Convert.ToSingle(bGap - _CornerRadius), 0f, Convert.ToSingle(_CornerRadius));
             rect.Location = new System.Drawing.Point(0, 0);
-			aPath.AddArc(rect, 180, 90);
+			if (_CornerRadius > 0) aPath.AddArc(rect, 180, 90);
+			using (System.Drawing.Drawing2D.Matrix move = new System.Drawing.Drawing2D.Matrix())
+			{
+				move.Translate(lGap, tGap);
+				aPath.Transform(move);
+			}
 
 			// Fill comes before the stroke so the outline draws over the fill's edge.
 			aBrush = GetMyBrush(e);
@@ -93,6 +100,7 @@ namespace Jaltazo.SelneMex
 			aPen = GetMyPen();
 			e.Graphics.DrawPath(aPen, aPath);
 			aPen.Dispose();
+			aPath.Dispose();
 		}
 	}
 }

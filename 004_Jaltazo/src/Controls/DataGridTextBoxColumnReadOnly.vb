@@ -47,7 +47,7 @@ Public Class DataGridTextBoxColumnReadOnly
 
         ' Black is used for any cell text other than the three keywords, whatever brush the grid
         ' passed in.
-        foreBrush = New SolidBrush(Color.Black)
+        foreBrush = Brushes.Black
 
         ' Even rows (0, 2, 4…) take Backcolor and odd rows take AlternatingBackColor, so with the
         ' defaults row 3 is painted Silver.
@@ -62,15 +62,16 @@ Public Class DataGridTextBoxColumnReadOnly
         If Not IsDBNull(CellValue) Then
             ' Green marks same branch, blue same bank, red other bank.
             If CType(CellValue, String) = "同店" Then
-                foreBrush = New SolidBrush(Color.Green)
+                foreBrush = Brushes.Green
             ElseIf CType(CellValue, String) = "同行" Then
-                foreBrush = New SolidBrush(Color.Blue)
+                foreBrush = Brushes.Blue
             ElseIf CType(CellValue, String) = "他行" Then
-                foreBrush = New SolidBrush(Color.Red)
+                foreBrush = Brushes.Red
             End If
         End If
         ' The replaced brushes go to the base class, which does the actual drawing.
         MyBase.Paint(g, bounds, source, rowNum, backBrush, foreBrush, alignToRight)
+        backBrush.Dispose()
     End Sub
 
     Protected Overloads Overrides Sub Paint(ByVal g As System.Drawing.Graphics, _

@@ -10,10 +10,10 @@ Public Class HControl
         If e.KeyCode = Keys.Enter Then
 
             If e.Shift Then
-                ctl.ParentForm.SelectNextControl(ctl, False, True, True, True)
+                Return ctl.ParentForm.SelectNextControl(ctl, False, True, True, True)
 
             Else
-                ctl.ParentForm.SelectNextControl(ctl, True, True, True, True)
+                Return ctl.ParentForm.SelectNextControl(ctl, True, True, True, True)
             End If
 
         End If
@@ -25,7 +25,7 @@ Public Class HControl
     ''' </summary>
     Public Shared Function SelectNextControl(ByVal ctl As UserControl, Optional ByVal forward As Boolean = True) As Boolean
 
-        ctl.ParentForm.SelectNextControl(ctl, forward, True, True, True)
+        Return ctl.ParentForm.SelectNextControl(ctl, forward, True, True, True)
 
     End Function
 End Class

@@ -172,7 +172,8 @@ Partial Public Class HFunctionKey
     End Sub
 
     Private Sub FunctionKey_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
-        Dim MIN_RESIZE_X As Integer = 764
+        ' The keys end at 788 (see LayoutKeys).
+        Dim MIN_RESIZE_X As Integer = 788
 
         If Width < MIN_RESIZE_X Then
             ' Setting Width raises Resize again; that nested call passes this check and lays out

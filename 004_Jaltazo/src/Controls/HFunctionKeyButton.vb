@@ -232,7 +232,8 @@ Partial Public Class HFunctionKeyButton
                     e.Graphics.DrawImage(_Image, 0, 0, Me.Width, Me.Height)
                 End If
             Else
-                e.Graphics.DrawImage(_ImageDisabled, 0, 0, Me.Width, Me.Height)
+                ' Without ImageDisabled the normal image is drawn.
+                e.Graphics.DrawImage(If(_ImageDisabled, _Image), 0, 0, Me.Width, Me.Height)
             End If
         Else
             If h Then
@@ -285,10 +286,12 @@ Partial Public Class HFunctionKeyButton
         End If
         ' The black shadow is drawn first, 2px down and right, so the coloured text lands on top
         ' of it. Swapping the order would hide the text.
-        e.Graphics.DrawString(Title, Me.Font, New SolidBrush(cf), PointTitle.X + 2, PointTitle.Y + 2)
-        e.Graphics.DrawString(Title, Me.Font, New SolidBrush(co), PointTitle.X, PointTitle.Y)
-        e.Graphics.DrawString(ts, Me.Font, New SolidBrush(cf), PointShift.X + 2, PointShift.Y + 2)
-        e.Graphics.DrawString(ts, Me.Font, New SolidBrush(co), PointShift.X, PointShift.Y)
+        Using ShadowBrush As New SolidBrush(cf), TextBrush As New SolidBrush(co)
+            e.Graphics.DrawString(Title, Me.Font, ShadowBrush, PointTitle.X + 2, PointTitle.Y + 2)
+            e.Graphics.DrawString(Title, Me.Font, TextBrush, PointTitle.X, PointTitle.Y)
+            e.Graphics.DrawString(ts, Me.Font, ShadowBrush, PointShift.X + 2, PointShift.Y + 2)
+            e.Graphics.DrawString(ts, Me.Font, TextBrush, PointShift.X, PointShift.Y)
+        End Using
 
     End Sub
 
@@ -351,7 +354,8 @@ Partial Public Class HFunctionKeyButton
             e.Graphics.DrawLine(darkpen, 2, Me.Height - 4, Me.Width - 4, Me.Height - 4)
             e.Graphics.DrawLine(darkpen, 1, Me.Height - 5, Me.Width - 3, Me.Height - 5)
         End If
-
+        lightpen.Dispose()
+        darkpen.Dispose()
 
     End Sub
 

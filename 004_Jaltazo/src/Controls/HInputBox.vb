@@ -235,6 +235,8 @@ Public Class HInputBox
         ' The outer event is raised before filtering. A handler that sets Handled keeps it,
         ' because the filter only ever sets it to True.
         RaiseEvent TextKeyPress(sender, e)
+        ' Control characters such as Backspace pass every filter below.
+        If Char.IsControl(e.KeyChar) Then Return
 
         'キーが文字列で押された場合
         Select Case InputType

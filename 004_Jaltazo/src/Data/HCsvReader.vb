@@ -192,9 +192,9 @@ Public Class HCsvReader
                     ' missing ones stay Nothing.
                     ReDim TempStringArray(ColumnNumber - 1)
                     Dim TempArray As [String]()
-                    ' The line is split on every comma first, and quotes are removed from each
-                    ' field afterwards.
-                    TempArray = TempString.Split(New [Char]() {","c})
+                    ' The line is split on each comma outside double quotes first, and quotes are
+                    ' removed from each field afterwards.
+                    TempArray = System.Text.RegularExpressions.Regex.Split(TempString, ",(?=(?:[^""]*""[^""]*"")*[^""]*$)")
                     For Cnt = 0 To TempArray.GetUpperBound(0)
                         TempArray(Cnt) = _
                         HString.RemoveDoubleQuotation(TempArray(Cnt))

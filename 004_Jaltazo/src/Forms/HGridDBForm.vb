@@ -86,6 +86,8 @@ Public Class HGridDBForm
   End Sub
 
   Private Sub HGridDBForm_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+    ' A form closed before the timer fired raises no AfterLoad.
+    Me.TimerAfterLoad.Enabled = False
     'データベース切断
     Call CloseDB()
   End Sub

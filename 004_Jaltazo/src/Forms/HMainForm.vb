@@ -87,14 +87,14 @@ Public Class HMainForm
       Dim strFiles As String
       'プログラム実行時に渡す文字列作成
       Dim nfileNum As Integer
-      ' Each full path is followed by one space, .exe files first and then .dll files. For
-      ' example, C:\App\a.exe and C:\App\b.dll give "C:\App\a.exe C:\App\b.dll ".
+      ' Each full path is quoted and followed by one space, .exe files first and then .dll files.
+      ' For example, C:\App\a.exe and C:\App\b.dll give "C:\App\a.exe" "C:\App\b.dll" and a space.
       For nfileNum = 0 To listExeFiles.GetUpperBound(0)
-        strFiles = strFiles + listExeFiles(nfileNum) + " "
+        strFiles = strFiles + """" + listExeFiles(nfileNum) + """ "
       Next
       Dim listDLLFiles() As String = IO.Directory.GetFiles(Application.StartupPath, "*.dll")
       For nfileNum = 0 To listDLLFiles.GetUpperBound(0)
-        strFiles = strFiles + listDLLFiles(nfileNum) + " "
+        strFiles = strFiles + """" + listDLLFiles(nfileNum) + """ "
       Next
       ' The tool must sit beside this program; if it is absent, Process.Start throws and the error
       ' dialog is shown.

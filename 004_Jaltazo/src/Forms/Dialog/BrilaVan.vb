@@ -84,6 +84,7 @@ Optional ByVal title As String = "確認") As DialogResult
 Optional ByVal FilterTxt As String = "", _
 Optional ByVal Title As String = "") As String
         Dim FileOpen As New OpenFileDialog
+        FileOpen.FileName = FileName
         FileOpen.InitialDirectory = InitDir
         ' Example: Ext "CSV" with FilterTxt "カンマ区切りテキスト" gives
         ' "カンマ区切りテキストファイル(*.CSV)|*.CSV|すべてのファイル(*.*)|*.*". Without FilterTxt the label starts with
@@ -204,6 +205,7 @@ Public Class HDrawing
         '四角形の描画
         e.FillRectangle(pathGradientBrush, rc)
         pathGradientBrush.Dispose()
+        path.Dispose()
     End Function
 
     ''' <summary>
@@ -249,7 +251,7 @@ Public Class HXlsReader
     & ";Extended Properties=" & ParamExcel.ExtendedProperties & ";"
             Else
                 constr = "Provider=" & ParamExcel.Provider & ";Data Source=" & XlsFileName _
-    & ";Extended Properties=" & ParamExcel.ExtendedProperties & ";HDR=NO;"
+    & ";Extended Properties=""" & ParamExcel.ExtendedProperties & ";HDR=NO"";"
             End If
             cn.ConnectionString = constr
             cn.Open()
@@ -305,10 +307,13 @@ Public Class HSql
 
     Public Shared Function CreateConnectionString(ByVal ServerName As String, _
     ByVal DatabaseName As String, Optional ByRef cn As SqlClient.SqlConnection = Nothing) As String
-        ' Example: "SRV", "Sales" gives "integrated security=SSPI;data source=SRV;persist security
-        ' info=False;Pooling=false;initial catalog=Sales". Pooling=false makes every Open a new
-        ' physical connection.
-        CreateConnectionString = SQL_CONNECTIONSTRING1 & ServerName & SQL_CONNECTIONSTRING2 & DatabaseName
+        ' Example: "SRV", "Sales" gives integrated security, data source SRV, persist security info
+        ' False, Pooling false and initial catalog Sales. Pooling=false makes every Open a new
+        ' physical connection. The builder quotes each value, so a ";" in a name stays part of it.
+        Dim builder As New SqlClient.SqlConnectionStringBuilder(SQL_CONNECTIONSTRING1 & SQL_CONNECTIONSTRING2)
+        builder.DataSource = ServerName
+        builder.InitialCatalog = DatabaseName
+        CreateConnectionString = builder.ConnectionString
 
         ' When a connection is passed, its string is set too, so it must not be open at that
         ' point.
@@ -320,13 +325,18 @@ Public Class HSql
     Public Shared Function CreateConnectionString(ByVal param As Jaltazo.Parameter.HDatabase) As String
         Dim connstr As String
         ' LoginMode 1 uses Windows authentication. Any other value sends UserID and Password as a
-        ' SQL Server login.
+        ' SQL Server login. The builder quotes each value, so a ";" in a value stays part of it.
+        Dim builder As SqlClient.SqlConnectionStringBuilder
         If param.LoginMode = 1 Then
-            connstr = SQL_CONNECTIONSTRING1 & param.InstanceName & SQL_CONNECTIONSTRING2 & param.DatabaseName
+            builder = New SqlClient.SqlConnectionStringBuilder(SQL_CONNECTIONSTRING1 & SQL_CONNECTIONSTRING2)
         Else
-            connstr = SQL_CONNECTIONSTRING1_SQL & param.InstanceName & SQL_CONNECTIONSTRING2 & param.DatabaseName & ";"
-            connstr = connstr & "Password=" & param.Password & ";User ID=" & param.UserID
+            builder = New SqlClient.SqlConnectionStringBuilder(SQL_CONNECTIONSTRING1_SQL & SQL_CONNECTIONSTRING2)
+            builder.Password = param.Password
+            builder.UserID = param.UserID
         End If
+        builder.DataSource = param.InstanceName
+        builder.InitialCatalog = param.DatabaseName
+        connstr = builder.ConnectionString
         CreateConnectionString = connstr
     End Function
 
@@ -452,13 +462,14 @@ Public Class HSql
         Dim flag As Boolean = False
         Dim ds As New DataSet
 
-        ' Every user table name is fetched and compared in code after trimming both sides, so a
-        ' table of that name in any schema matches. A query failure goes to the caller.
+        ' Every user table name is fetched and compared in code after trimming both sides, with
+        ' case ignored as the server does, so a table of that name in any schema matches. A query
+        ' failure goes to the caller.
         Dim cmdd As New SqlClient.SqlDataAdapter("SELECT * FROM sysobjects WHERE type = 'U'", cn)
         cmdd.Fill(ds, "sysobjects")
         If ds.Tables("sysobjects").Rows.Count > 0 Then
             For i As Integer = 0 To ds.Tables("sysobjects").Rows.Count - 1
-                If Trim(ds.Tables("sysobjects").Rows(i).Item("name")) = Trim(tablename) Then
+                If String.Equals(Trim(ds.Tables("sysobjects").Rows(i).Item("name")), Trim(tablename), StringComparison.OrdinalIgnoreCase) Then
                     flag = True
                     Exit For
                 End If
@@ -476,7 +487,7 @@ Public Class HSql
         cmdd.Fill(ds, "sysobjects")
         If ds.Tables("sysobjects").Rows.Count > 0 Then
             For i As Integer = 0 To ds.Tables("sysobjects").Rows.Count - 1
-                If Trim(ds.Tables("sysobjects").Rows(i).Item("name")) = Trim(viewname) Then
+                If String.Equals(Trim(ds.Tables("sysobjects").Rows(i).Item("name")), Trim(viewname), StringComparison.OrdinalIgnoreCase) Then
                     flag = True
                     Exit For
                 End If

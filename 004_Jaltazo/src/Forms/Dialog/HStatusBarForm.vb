@@ -34,9 +34,10 @@ Public Class HStatusBarForm
         Dim sizef As New SizeF
         msg = lblStatus.Text
         sizef = g.MeasureString(msg, lblStatus.Font)
+        g.Dispose()
         Dim work As Integer
         work = sizef.Width
-        If work >= lblStatus.Width Then
+        If work >= DEF_LABEL_WIDTH Then
             '収まらない
             lblStatus.Width = work + DEF_SPACE
             Me.Width = lblStatus.Width + 12 + 12
