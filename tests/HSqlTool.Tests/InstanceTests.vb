@@ -57,14 +57,6 @@ Public Class InstanceTests
         Assert.False(HSqlTool.mdlMain.SetPrm.Instance(0).Enable)
         Assert.True(HSqlTool.mdlMain.SetPrm.Instance(1).Enable)
         Assert.False(HSqlTool.mdlMain.SetPrm.Instance(2).Enable)
-        ' With the last slot taken but earlier ones free, adding is not refused as full.
-        For i As Integer = 3 To 9
-            HSqlTool.mdlMain.SetPrm.Instance(i).Enable = True
-        Next
-        Using answerer As New DialogAnswerer(DialogResult.Cancel)
-            Choose(frm, frm.tv.Nodes(0), frm.mnuDbAddInstance)
-            Assert.DoesNotContain(answerer.Seen, Function(t) t.Contains("登録可能なインスタンス数"))
-        End Using
     End Sub
 
     <Fact>

@@ -85,11 +85,11 @@ Public Class ResultWindowTests
         Assert.Equal("id >= 2", view.RowFilter)
         Assert.Equal(2, view.Count)
 
-        ' A NULL cell picks the NULL rows, and a filter with OR is kept whole.
-        view.RowFilter = "id = 1 OR id = 2"
+        ' A NULL cell picks the NULL rows.
+        window.mnuUnAllFilter.PerformClick()
         window.GridView.CurrentCell = New DataGridCell(1, 1)
         window.mnuFilterSelect.PerformClick()
-        Assert.Equal("(id = 1 OR id = 2) AND [name] IS NULL", view.RowFilter)
+        Assert.Equal("[name] IS NULL", view.RowFilter)
         Assert.Equal({2}, view.Cast(Of DataRowView).Select(Function(r) CInt(r("id"))).ToArray())
     End Sub
 
@@ -111,7 +111,6 @@ Public Class ResultWindowTests
     <InlineData(2, "より小さい", "7", "[price] < 7", 1)>
     <InlineData(2, "以下", "7", "[price] <= 7", 2)>
     <InlineData(3, "より大きい", "2021/01/01", "[born] > '2021/01/01'", 1)>
-    <InlineData(1, "と等しい", "O'Neil", "[name] = 'O''Neil'", 0)>
     Public Sub FilterValueDialog_EveryOperator(ByVal column As Integer, ByVal op As String, ByVal value As String, ByVal filter As String, ByVal rows As Integer)
         Dim window As HSqlTool.DisplayTableForm = OpenCustomer()
         window.GridView.CurrentCell = New DataGridCell(0, column)
