@@ -17,13 +17,6 @@ Imports Jaltazo.Parameter
     Public Instance(MAX_INSTANCE) As InstanceParam
     Public LastPCName As String = ""
 
-    Private Const SQL_CONNECTIONSTRING1 As String = "integrated security=SSPI;data source="
-    ''' <summary>
-    ''' With pooling off, every Open makes a new physical connection.
-    ''' </summary>
-    Private Const SQL_CONNECTIONSTRING2 As String = ";persist security info=False;Pooling=false;initial catalog="
-    Private Const SQL_CONNECTIONSTRING1_SQL As String = "integrated security=false;data source="
-
     Public Sub New()
         MyBase.New()
 
@@ -34,21 +27,12 @@ Imports Jaltazo.Parameter
 
     ''' <summary>
     ''' LoginMode 1 gives Windows login: instance "SV1" and database "master" give integrated
-    ''' security, data source SV1, persist security info False, Pooling false and initial catalog
-    ''' master. Any other mode adds Password and User ID. The builder quotes each value, so a ";"
-    ''' or "key=value" in a name or password stays part of that value.
+    ''' security, data source SV1, persist security info False, Pooling false (every Open makes a
+    ''' new physical connection) and initial catalog master. Any other mode adds Password and User
+    ''' ID. The library's HSql builds it, quoting each value, so a ";" or "key=value" in a name or
+    ''' password stays part of that value.
     ''' </summary>
     Public Function CreateConnectionString(ByVal param As Jaltazo.Parameter.HDatabase) As String
-        Dim rReturn As SqlClient.SqlConnectionStringBuilder
-        If param.LoginMode = 1 Then
-            rReturn = New SqlClient.SqlConnectionStringBuilder(SQL_CONNECTIONSTRING1 & SQL_CONNECTIONSTRING2)
-        Else
-            rReturn = New SqlClient.SqlConnectionStringBuilder(SQL_CONNECTIONSTRING1_SQL & SQL_CONNECTIONSTRING2)
-            rReturn.Password = param.Password
-            rReturn.UserID = param.UserID
-        End If
-        rReturn.DataSource = param.InstanceName
-        rReturn.InitialCatalog = param.DatabaseName
-        Return rReturn.ConnectionString
+        Return Jaltazo.Data.HSql.CreateConnectionString(param)
     End Function
 End Class

@@ -308,12 +308,9 @@ Public Class HSql
     Public Shared Function CreateConnectionString(ByVal ServerName As String, _
     ByVal DatabaseName As String, Optional ByRef cn As SqlClient.SqlConnection = Nothing) As String
         ' Example: "SRV", "Sales" gives integrated security, data source SRV, persist security info
-        ' False, Pooling false and initial catalog Sales. Pooling=false makes every Open a new
-        ' physical connection. The builder quotes each value, so a ";" in a name stays part of it.
-        Dim builder As New SqlClient.SqlConnectionStringBuilder(SQL_CONNECTIONSTRING1 & SQL_CONNECTIONSTRING2)
-        builder.DataSource = ServerName
-        builder.InitialCatalog = DatabaseName
-        CreateConnectionString = builder.ConnectionString
+        ' False, Pooling false and initial catalog Sales: Windows login (LoginMode 1) through the
+        ' overload below. Pooling=false makes every Open a new physical connection.
+        CreateConnectionString = CreateConnectionString(New Parameter.HDatabase With {.InstanceName = ServerName, .DatabaseName = DatabaseName, .LoginMode = 1})
 
         ' When a connection is passed, its string is set too, so it must not be open at that
         ' point.
