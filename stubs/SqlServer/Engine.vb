@@ -389,7 +389,7 @@ Public Class Engine
                 Rows("Text", lines.Select(Function(l) New Object() {l}), reply)
             Case "sp_who"
                 Rows("spid ecid status loginame hostname blk dbname cmd request_id",
-                     Program.Sessions.Where(Function(s) s.Engine IsNot Nothing).Select(Function(s) New Object() {s.Spid, 0, If(s Is _Session, "runnable", "sleeping"), s.LoginName, s.HostName, "0", s.Database, If(s Is _Session, "SELECT", "AWAITING COMMAND"), 0}), reply)
+                     Program.Sessions.Where(Function(s) s.Engine IsNot Nothing AndAlso s.Connected).Select(Function(s) New Object() {s.Spid, 0, If(s Is _Session, "runnable", "sleeping"), s.LoginName, s.HostName, "0", s.Database, If(s Is _Session, "SELECT", "AWAITING COMMAND"), 0}), reply)
             Case "sp_addextendedproperty"
                 Exec("INSERT INTO __extprops VALUES (@t, @c, @n, @v)", "@t", arg(5, "@level1name"), "@c", arg(7, "@level2name"), "@n", arg(0, "@name"), "@v", arg(1, "@value"))
                 reply.Done(0, 0)
@@ -420,7 +420,7 @@ Public Class Engine
 
 #Region "databases, backup and restore"
     Private Function InUse(ByVal db As String) As Boolean
-        Return Program.Sessions.Any(Function(s) s IsNot _Session AndAlso s.Engine IsNot Nothing AndAlso s.Database.Equals(db, StringComparison.OrdinalIgnoreCase))
+        Return Program.Sessions.Any(Function(s) s IsNot _Session AndAlso s.Engine IsNot Nothing AndAlso s.Connected AndAlso s.Database.Equals(db, StringComparison.OrdinalIgnoreCase))
     End Function
 
     Private Sub CreateDatabase(ByVal db As String)

@@ -13,6 +13,16 @@ Public Class Session
     Public Engine As Engine
     Private _TdsVersion As UInteger = &H74000004UI
 
+    ''' <summary>
+    ''' False once the client has closed its end: its session may still wait for the gate before it
+    ''' ends, and holds no database meanwhile.
+    ''' </summary>
+    Public ReadOnly Property Connected() As Boolean
+        Get
+            Return Not (_Client.Client.Poll(0, SelectMode.SelectRead) AndAlso _Client.Available = 0)
+        End Get
+    End Property
+
     Public Sub New(ByVal client As TcpClient, ByVal spid As Integer)
         _Client = client
         _Tds = New TdsStream(client.GetStream())
