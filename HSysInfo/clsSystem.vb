@@ -29,20 +29,18 @@ Public Class clsSystem
         ' returning.
         Cursor.Current = Cursors.WaitCursor
 
-        Dim gCom As Object
+        Dim fso As Object
         Dim sysinfo As String = ""
         Dim i As Integer
         Dim Drives() As String = System.Environment.GetLogicalDrives
-        Dim objCaption As Object
+        Dim objDrive As Object
 
 
-        Dim sCaption As String
+        Dim sDrive As String
         Dim sDriveLetter As String
 
         sysinfo &= "========================================" & vbCrLf
         sysinfo &= "システム情報" & vbCrLf
-        If File.Exists(sysinfopath) Then
-        End If
         sysinfo &= "========================================" & vbCrLf
         sysinfo &= "日付：" & Now & vbCrLf
         sysinfo &= vbCrLf
@@ -119,22 +117,22 @@ Public Class clsSystem
         sysinfo &= "■ドライブ情報" & vbCrLf
 
         '共通処理
-        gCom = CreateObject("Scripting.FileSystemObject")
+        fso = CreateObject("Scripting.FileSystemObject")
 
-        For Each sCaption In Drives
+        For Each sDrive In Drives
 
             ' GetDrive is given only the letter, so "C:\" becomes "C".
-            sDriveLetter = Mid(sCaption, 1, 1)
+            sDriveLetter = Mid(sDrive, 1, 1)
 
             ' This is a late-bound COM call, so it only compiles without Option Strict.
-            objCaption = gCom.GetDrive(sDriveLetter)
+            objDrive = fso.GetDrive(sDriveLetter)
 
-            sysinfo &= vbTab & sCaption
+            sysinfo &= vbTab & sDrive
 
             ' DriveType codes come from FileSystemObject: 0 unknown, 1 removable, 2 fixed, 3
             ' network, 4 CD-ROM, 5 RAM disk. Size is read only for fixed disks, so empty removable
             ' or CD drives are never queried for space.
-            Select Case objCaption.DriveType
+            Select Case objDrive.DriveType
                 Case 0
                     sysinfo &= " 不明" & vbCrLf
                 Case 1
@@ -143,11 +141,11 @@ Public Class clsSystem
                     sysinfo &= " ハードディスク" & vbCrLf
                     ' Bytes are divided by 1048576 to get MB, then by 1024 to get GB. For example,
                     ' 500107862016 bytes gives about 476940 MB, shown as 465.76.
-                    Dim gSize As Decimal = CType(objCaption.TotalSize, Decimal) / 1048576
+                    Dim gSize As Decimal = CType(objDrive.TotalSize, Decimal) / 1048576
                     Dim gSize2 As Single = gSize / 1024
                     sysinfo &= vbTab & vbTab & "容量：" & vbTab & Format(gSize2, "0.00") & "GBバイト" & vbCrLf
 
-                    gSize = CType(objCaption.FreeSpace, Decimal) / 1048576
+                    gSize = CType(objDrive.FreeSpace, Decimal) / 1048576
                     gSize2 = gSize / 1024
                     sysinfo &= vbTab & vbTab & "空き領域：" & vbTab & Format(gSize2, "0.00") & "GBバイト" & vbCrLf
                 Case 3

@@ -37,29 +37,29 @@ Public Class frmMain
         ' Element 0 is this program's own path, so extra arguments start at index 1. With none,
         ' appfile and modulefile stay Nothing.
         If args.GetUpperBound(0) >= 1 Then
-            Dim apppcnt, moduleCnt As Integer
-            apppcnt = 0
+            Dim appCnt, moduleCnt As Integer
+            appCnt = 0
             moduleCnt = 0
             Dim i As Integer
             For i = 1 To args.GetUpperBound(0)
                 ' The first pass only counts to size the arrays, so both passes must use identical
                 ' tests. The match is case-sensitive, so ".EXE" is ignored.
                 If Path.GetExtension(args(i)) = ".exe" Then
-                    apppcnt = apppcnt + 1
+                    appCnt = appCnt + 1
                 ElseIf Path.GetExtension(args(i)) = ".dll" Then
                     moduleCnt = moduleCnt + 1
                 End If
             Next
             ' A count of zero gives ReDim x(-1), an empty array rather than Nothing.
-            ReDim appfile(apppcnt - 1)
+            ReDim appfile(appCnt - 1)
             ReDim modulefile(moduleCnt - 1)
-            apppcnt = 0
+            appCnt = 0
             moduleCnt = 0
             For i = 1 To args.GetUpperBound(0)
                 If Path.GetExtension(args(i)) = ".exe" Then
                     'ファイルのパスを取得
-                    appfile(apppcnt) = args(i)
-                    apppcnt = apppcnt + 1
+                    appfile(appCnt) = args(i)
+                    appCnt = appCnt + 1
                 ElseIf Path.GetExtension(args(i)) = ".dll" Then
                     'ファイルのパスを取得
                     modulefile(moduleCnt) = args(i)
@@ -100,9 +100,8 @@ Public Class frmMain
 
         'OK ボタンがクリックされたとき、選択されたファイルに保存する
         If vsaveFile.ShowDialog() = DialogResult.OK Then
-            Dim sWriter As Object
             ' Code page 932 is Shift_JIS; False overwrites an existing file.
-            sWriter = New StreamWriter(vsaveFile.FileName, False, System.Text.Encoding.GetEncoding(932))
+            Dim sWriter As New StreamWriter(vsaveFile.FileName, False, System.Text.Encoding.GetEncoding(932))
             sWriter.Write(txtData.Text)
             sWriter.Close()
         End If
@@ -121,13 +120,12 @@ Public Class frmMain
     Private Sub btnSendMail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendMail.Click
         Try
             Dim title, strTo, msgBody, setData As String
-            Dim c, work As Char
+            Dim work As Char
             Dim i As Integer
 
             title = "システム情報 "
             strTo = "support@vendor.example"
             msgBody = txtData.Text
-            c = "0"
             setData = ""
 
             For i = 0 To msgBody.Length - 1
