@@ -36,17 +36,17 @@ Public Class AddInstanceDialog
         '[1]
         'インスタンスを取得
         Dim i As Integer
-        Dim V, SQLApp
+        Dim Servers, SQLApp
         Dim j As Integer
         Try
             SQLApp = CreateObject("SQLDMO.Application")
-            V = SQLApp.ListAvailableSQLServers
-            i = CInt(V.count)
+            Servers = SQLApp.ListAvailableSQLServers
+            i = CInt(Servers.count)
             Me.InstanceList.Items.Clear()
             For j = 1 To i
-                Me.InstanceList.Items.Add(V.Item(j))
+                Me.InstanceList.Items.Add(Servers.Item(j))
             Next j
-            V = Nothing
+            Servers = Nothing
             SQLApp = Nothing
         Catch ex As Exception
             ProgressDlg.Close()

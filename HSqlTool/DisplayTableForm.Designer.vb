@@ -23,7 +23,7 @@ Partial Class DisplayTableForm
     Public WithEvents GridView As Jaltazo.HDataGrid
     Friend WithEvents mnuFilterSelect As System.Windows.Forms.MenuItem
     Friend WithEvents mnuFilterNotSelect As System.Windows.Forms.MenuItem
-    Friend WithEvents mnuFilterSerch As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFilterSearch As System.Windows.Forms.MenuItem
     Friend WithEvents mnuUnAllFilter As System.Windows.Forms.MenuItem
     Friend WithEvents cmnFilter As System.Windows.Forms.ContextMenu
     Friend WithEvents mnuFilterInput As System.Windows.Forms.MenuItem
@@ -35,7 +35,7 @@ Partial Class DisplayTableForm
         Me.cmnFilter = New System.Windows.Forms.ContextMenu()
         Me.mnuFilterSelect = New System.Windows.Forms.MenuItem()
         Me.mnuFilterNotSelect = New System.Windows.Forms.MenuItem()
-        Me.mnuFilterSerch = New System.Windows.Forms.MenuItem()
+        Me.mnuFilterSearch = New System.Windows.Forms.MenuItem()
         Me.mnuFilterInput = New System.Windows.Forms.MenuItem()
         Me.mnuUnAllFilter = New System.Windows.Forms.MenuItem()
         Me.MenuItem1 = New System.Windows.Forms.MenuItem()
@@ -71,7 +71,7 @@ Partial Class DisplayTableForm
         '
         'cmnFilter
         '
-        Me.cmnFilter.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuFilterSelect, Me.mnuFilterNotSelect, Me.MenuItem1, Me.mnuFilterSerch, Me.mnuFilterInput, Me.MenuItem2, Me.mnuUnAllFilter})
+        Me.cmnFilter.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuFilterSelect, Me.mnuFilterNotSelect, Me.MenuItem1, Me.mnuFilterSearch, Me.mnuFilterInput, Me.MenuItem2, Me.mnuUnAllFilter})
         '
         'mnuFilterSelect
         '
@@ -83,10 +83,10 @@ Partial Class DisplayTableForm
         Me.mnuFilterNotSelect.Index = 1
         Me.mnuFilterNotSelect.Text = "非選択フィルタ"
         '
-        'mnuFilterSerch
+        'mnuFilterSearch
         '
-        Me.mnuFilterSerch.Index = 3
-        Me.mnuFilterSerch.Text = "フィルタ対象..."
+        Me.mnuFilterSearch.Index = 3
+        Me.mnuFilterSearch.Text = "フィルタ対象..."
         '
         'mnuFilterInput
         '

@@ -1,6 +1,5 @@
 Imports Jaltazo.Data.HDb
 Imports Jaltazo.Forms.Dialog.HDialog
-Imports Jaltazo.Utility
 Imports HSqlTool.Data
 Imports Jaltazo
 Imports Jaltazo.Forms
@@ -97,21 +96,21 @@ Public Class DisplayTableForm
     End Sub
 
     Private Sub ExportData()
-        Dim FileNmae As String
+        Dim FileName As String
         ' An export already running (its progress lets keys through) is not started again.
         If Bar IsNot Nothing Then Exit Sub
         Try
             ' The default file name is the table name plus .csv in the export folder.
-            FileNmae = SaveFile(Me.TableName + ".csv", HEnvironment.GetEnvironmentFolder(HEnvironment.FolderTypes.ExportFolder, False), "csv", "カンマ区切りテキスト", "")
+            FileName = SaveFile(Me.TableName + ".csv", HEnvironment.GetEnvironmentFolder(HEnvironment.FolderTypes.ExportFolder, False), "csv", "カンマ区切りテキスト", "")
             ' An empty name means the save dialog was cancelled.
-            If FileNmae = "" Then
+            If FileName = "" Then
                 Exit Sub
             End If
             Bar = New Jaltazo.Forms.Dialog.HProgressBarForm
             Bar.Value = 0
             MsgProc = TableName + "保存中..."
             Bar.Show()
-            Wt = New HDBCsvWriter(FileNmae, False)
+            Wt = New HDBCsvWriter(FileName, False)
             Wt.TrimAll = True
 
             AddHandler Wt.Progress, AddressOf Progress
@@ -140,13 +139,12 @@ Public Class DisplayTableForm
 
     Private Sub Filter_Popup(sender As System.Object, e As System.EventArgs) Handles cmnFilter.Popup
         Try
-            Dim Dt As DataTable = ds.Tables(TableName)
             Dim MousePos As System.Drawing.Point = System.Windows.Forms.Control.MousePosition
             ' HitTest needs grid client coordinates, so the screen position is converted through
             ' the control that opened the menu.
             Dim DisPos As System.Drawing.Point = cmnFilter.SourceControl.PointToClient(MousePos)
             Dim ht As System.Windows.Forms.DataGrid.HitTestInfo = Me.GridView.HitTest(DisPos.X, DisPos.Y)
-            Dim rowida As Integer = -1
+            Dim rowIndex As Integer = -1
 
             Select Case ht.Type
 
@@ -154,7 +152,7 @@ Public Class DisplayTableForm
                     Console.WriteLine("セル'{0}'がクリックされました。", ht.Row)
 
                 Case System.Windows.Forms.DataGrid.HitTestType.RowHeader
-                    rowida = ht.Row
+                    rowIndex = ht.Row
                     Console.WriteLine("行ヘッダ'{0}'がクリックされました。", ht.Row)
 
                 Case Else
@@ -162,7 +160,7 @@ Public Class DisplayTableForm
 
             End Select
 
-            If rowida = -1 Then
+            If rowIndex = -1 Then
                 Exit Sub
             End If
         Catch ex As Exception
@@ -265,7 +263,7 @@ Public Class DisplayTableForm
         End Try
     End Sub
 
-    Private Sub mnuFilterSerch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFilterSerch.Click
+    Private Sub mnuFilterSerch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFilterSearch.Click
         Dim flt As FilterValueDialog
         Dim Ret As Boolean
         Dim Column As Integer

@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On 
-Imports Jaltazo.FileIO
 Imports System.Drawing
 Imports Jaltazo.Parameter
 Imports Jaltazo.Forms.Dialog

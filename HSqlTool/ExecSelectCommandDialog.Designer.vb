@@ -14,7 +14,7 @@ Partial Class ExecSelectCommandDialog
     'Windows フォーム デザイナで必要です。
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents txtInstanceName As Jaltazo.HTextBox
+    Friend WithEvents txtSelectCommand As Jaltazo.HTextBox
     'メモ: 以下のプロシージャは Windows フォーム デザイナで必要です。
     'Windows フォーム デザイナを使用して変更できます。  
     'コード エディタを使って変更しないでください。
@@ -22,7 +22,7 @@ Partial Class ExecSelectCommandDialog
     Private Sub InitializeComponent()
       Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(ExecSelectCommandDialog))
       Me.Label1 = New System.Windows.Forms.Label
-      Me.txtInstanceName = New Jaltazo.HTextBox
+      Me.txtSelectCommand = New Jaltazo.HTextBox
       Me.SuspendLayout()
       '
       'btnCancel
@@ -49,32 +49,32 @@ Partial Class ExecSelectCommandDialog
       Me.Label1.TabIndex = 3
       Me.Label1.Text = "SELECT文"
       '
-      'txtInstanceName
+      'txtSelectCommand
       '
-      Me.txtInstanceName.AutoWidth = False
-      Me.txtInstanceName.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
-      Me.txtInstanceName.ImeMode = System.Windows.Forms.ImeMode.NoControl
-      Me.txtInstanceName.InputType = Jaltazo.HControls.InputTypes.NoControl
-      Me.txtInstanceName.Location = New System.Drawing.Point(76, 12)
-      Me.txtInstanceName.MaxByteLength = -1
-      Me.txtInstanceName.Name = "txtInstanceName"
-      Me.txtInstanceName.SelectedBackColor = System.Drawing.Color.LightBlue
-      Me.txtInstanceName.Size = New System.Drawing.Size(304, 19)
-      Me.txtInstanceName.TabIndex = 0
-      Me.txtInstanceName.Text = ""
-      Me.txtInstanceName.Value = Nothing
+      Me.txtSelectCommand.AutoWidth = False
+      Me.txtSelectCommand.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
+      Me.txtSelectCommand.ImeMode = System.Windows.Forms.ImeMode.NoControl
+      Me.txtSelectCommand.InputType = Jaltazo.HControls.InputTypes.NoControl
+      Me.txtSelectCommand.Location = New System.Drawing.Point(76, 12)
+      Me.txtSelectCommand.MaxByteLength = -1
+      Me.txtSelectCommand.Name = "txtSelectCommand"
+      Me.txtSelectCommand.SelectedBackColor = System.Drawing.Color.LightBlue
+      Me.txtSelectCommand.Size = New System.Drawing.Size(304, 19)
+      Me.txtSelectCommand.TabIndex = 0
+      Me.txtSelectCommand.Text = ""
+      Me.txtSelectCommand.Value = Nothing
       '
       'ExecSelectCommandDialog
       '
       Me.AutoScaleBaseSize = New System.Drawing.Size(5, 12)
       Me.BackgroundImage = CType(resources.GetObject("$this.BackgroundImage"), System.Drawing.Image)
       Me.ClientSize = New System.Drawing.Size(398, 76)
-      Me.Controls.Add(Me.txtInstanceName)
+      Me.Controls.Add(Me.txtSelectCommand)
       Me.Controls.Add(Me.Label1)
       Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
       Me.Name = "ExecSelectCommandDialog"
       Me.Controls.SetChildIndex(Me.Label1, 0)
-      Me.Controls.SetChildIndex(Me.txtInstanceName, 0)
+      Me.Controls.SetChildIndex(Me.txtSelectCommand, 0)
       Me.Controls.SetChildIndex(Me.btnCancel, 0)
       Me.Controls.SetChildIndex(Me.btnOk, 0)
       Me.ResumeLayout(False)

@@ -8,10 +8,10 @@ Public Class ExecSelectCommandDialog
   Public SelectCommand As String = ""
 
   Private Sub ExecSelectCommandDialog_LoadSetting(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.LoadSetting
-    Me.txtInstanceName.Text = SelectCommand
+    Me.txtSelectCommand.Text = SelectCommand
   End Sub
 
-  Private Sub AddInstanceDialog_SaveSetting(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.SaveSetting
-    SelectCommand = Me.txtInstanceName.Text
+  Private Sub ExecSelectCommandDialog_SaveSetting(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.SaveSetting
+    SelectCommand = Me.txtSelectCommand.Text
   End Sub
 End Class

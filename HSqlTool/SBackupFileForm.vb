@@ -3,7 +3,7 @@ Public Class SBackupFileForm
 
     Public BackupFile As String = ""
 
-    Private Sub SBackupFolderForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SBackupFileForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         txtBackupPath.Text = BackupFile
     End Sub
 
@@ -24,7 +24,7 @@ Public Class SBackupFileForm
         End Try
     End Sub
 
-    Private Sub SBackupFolderForm_SaveSetting(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SaveSetting
+    Private Sub SBackupFileForm_SaveSetting(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SaveSetting
         ' BackupFile keeps its preset value until SaveSetting fires.
         BackupFile = txtBackupPath.Text()
 

@@ -150,7 +150,6 @@ Imports System.Text
             End If
         Catch ex As Exception
             ErrorDialog.MessageError(ex)
-        Finally
         End Try
         Return newBytes
 

@@ -9,11 +9,11 @@
     ''' Restores the defaults; the constructor calls this, so a new instance starts at width 200,
     ''' pinned and visible.
     ''' </summary>
-    Public Function ResetValue()
+    Public Sub ResetValue()
         LastPanelTreeWidth = 200
         PanelTreePin = True
         PanelTreeVisible = True
-    End Function
+    End Sub
 
     Public Sub New()
         MyBase.New()

@@ -46,8 +46,8 @@ Public Class frmMain
             Me.tabMenu.Dock = DockStyle.Fill
 
             ' パラメータを読み込み
-            HSerialize.Deserialize(WinPrm, "WindowParam.xml")
-            HSerialize.Deserialize(SetPrm, "SettingParam.xml")
+            HSerialize.Deserialize(WinPrm, WindowParam.XML_FILENAME)
+            HSerialize.Deserialize(SetPrm, SettingParam.XML_FILENAME)
 
             ' The panel takes the saved width. The pin and visibility flags below are then forced
             ' to pinned and shown on every start, whatever was saved.
@@ -80,7 +80,7 @@ Public Class frmMain
         Dim Count As Integer = 0
         Try
             Dim i As Integer
-            For i = 0 To 9
+            For i = 0 To SettingParam.MAX_INSTANCE - 1
                 If SetPrm.Instance(i).Enable Then
                     Count += 1
                 End If
@@ -102,8 +102,8 @@ Public Class frmMain
             End If
             ' Settings are written even when the close was just cancelled. A failing save is
             ' swallowed so it never blocks closing.
-            HSerialize.Serialize(SetPrm, "SettingParam.xml")
-            HSerialize.Serialize(WinPrm, "WindowParam.xml")
+            HSerialize.Serialize(SetPrm, SettingParam.XML_FILENAME)
+            HSerialize.Serialize(WinPrm, WindowParam.XML_FILENAME)
         Catch ex As Exception
 
         End Try
@@ -211,7 +211,7 @@ Public Class frmMain
             Me.tv.Nodes.Add(tn)
 
             Dim i As Integer
-            For i = 0 To 9
+            For i = 0 To SettingParam.MAX_INSTANCE - 1
                 If SetPrm.Instance(i).Enable Then
                     db = New Parameter.HDatabase
                     db.InstanceName = SetPrm.Instance(i).InstanceName
@@ -270,11 +270,10 @@ Public Class frmMain
         End Try
     End Sub
 
-    Private Sub treMenu_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tv.KeyDown
+    Private Sub TreeMenu_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tv.KeyDown
         If e.KeyCode = Keys.Enter Then
-            Dim e2 As EventArgs = New EventArgs
             ' Enter acts like a double-click on the selected node.
-            TreeMenu_DoubleClick(tv, e2)
+            TreeMenu_DoubleClick(tv, New EventArgs)
         End If
 
     End Sub
@@ -463,7 +462,7 @@ Public Class frmMain
 
             OpenDB(tn, tn.DatabaseName, cn)
             ' The name is bracket-quoted, and the whole table is read with no row limit.
-            Dim dta As Object = New SqlDataAdapter("SELECT * FROM " & QuoteName(tn.Text), cn)
+            Dim dta As New SqlDataAdapter("SELECT * FROM " & QuoteName(tn.Text), cn)
 
             Dim tbl As New DataTable(tn.Text)
 
@@ -492,16 +491,13 @@ Public Class frmMain
     Private Sub DisplayView(ByVal tn As TreeNodeDB)
         Dim cn As New SqlClient.SqlConnection
         Dim bar As New Forms.Dialog.HStatusBarForm
-        Dim dta As Object
-
-
         Try
             bar.Message = "ビューのデータ取得中..."
             bar.Show()
             Application.DoEvents()
 
             OpenDB(tn, tn.DatabaseName, cn)
-            dta = New SqlDataAdapter("SELECT * FROM " & QuoteName(tn.Text), cn)
+            Dim dta As New SqlDataAdapter("SELECT * FROM " & QuoteName(tn.Text), cn)
 
             Dim tbl As New DataTable(tn.Text)
 
@@ -729,8 +725,7 @@ Public Class frmMain
     Private Sub TreeView_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tv.MouseUp
         Try
             If e.Button = Windows.Forms.MouseButtons.Right Then
-                Dim p As Point = New Point(e.X, e.Y)
-                Dim pSelect As Point = p
+                Dim pSelect As New Point(e.X, e.Y)
                 Dim tn As TreeNodeDB
                 ' GetNodeAt returns Nothing over empty space; then only add-instance is offered.
                 tn = CType(tv.GetNodeAt(pSelect), TreeNodeDB)
@@ -879,15 +874,15 @@ Public Class frmMain
         Try
             Frm = New AddInstanceDialog
             ' The list is treated as full when none of the ten slots is free.
-            If Array.FindIndex(SetPrm.Instance, 0, 10, Function(p) Not p.Enable) = -1 Then
-                HDialog.MessageOK("登録可能なインスタンス数は" & 10 & "までです。", "")
+            If Array.FindIndex(SetPrm.Instance, 0, SettingParam.MAX_INSTANCE, Function(p) Not p.Enable) = -1 Then
+                HDialog.MessageOK("登録可能なインスタンス数は" & SettingParam.MAX_INSTANCE & "までです。", "")
                 Exit Sub
             End If
             If Frm.ShowDialog(Me) = DialogResult.OK Then
                 Dim i As Integer
                 Dim blnAdd As Boolean = False
                 ' The new instance takes the first disabled slot.
-                For i = 0 To 9
+                For i = 0 To SettingParam.MAX_INSTANCE - 1
                     If SetPrm.Instance(i).Enable = False Then
                         SetPrm.Instance(i).Enable = True
                         SetPrm.Instance(i).InstanceName = Frm.InstanceName
@@ -920,7 +915,7 @@ Public Class frmMain
             Dim i As Integer
             ' Every slot with this name is disabled, so duplicate registrations are removed
             ' together.
-            For i = 0 To 9
+            For i = 0 To SettingParam.MAX_INSTANCE - 1
                 If inst_name = SetPrm.Instance(i).InstanceName Then
                     SetPrm.Instance(i).Enable = False
                 End If
@@ -973,12 +968,12 @@ Public Class frmMain
                 " ORDER BY     dbo.syscolumns.colorder "
 
             Dim cmd As SqlClient.SqlCommand
-            Dim adapter2 As SqlClient.SqlDataAdapter
+            Dim adapter As SqlClient.SqlDataAdapter
             cmd = New SqlClient.SqlCommand(cmdText, cn)
             cmd.Parameters.AddWithValue("@tablename", tablename)
-            adapter2 = New SqlClient.SqlDataAdapter(cmd)
+            adapter = New SqlClient.SqlDataAdapter(cmd)
 
-            adapter2.Fill(schema)
+            adapter.Fill(schema)
 
         Catch ex As Exception
             ErrorDialog.MessageError(ex)
@@ -1240,7 +1235,7 @@ Public Class frmMain
             Application.DoEvents()
 
             OpenDB(tn, tn.DatabaseName, cn)
-            Dim dta As Object = New SqlDataAdapter("EXEC " & QuoteName(tn.Text), cn)
+            Dim dta As New SqlDataAdapter("EXEC " & QuoteName(tn.Text), cn)
 
             Dim tbl As New DataTable(tn.Text)
 

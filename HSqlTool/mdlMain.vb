@@ -1,10 +1,8 @@
 Imports System.IO
 Imports Jaltazo.Parameter
 Imports Jaltazo.Forms.Dialog
-Imports Jaltazo.Util.File
 
 
-Imports Jaltazo.Util.Parameter
 
 Module mdlMain
     Public WinPrm As New WindowParam
@@ -18,9 +16,9 @@ Module mdlMain
 
         Try
             '簡易チェック
-            Dim myProcess As New System.Threading.Mutex(False, "Jaltazo.Tool.SqlTool")
+            Dim myMutex As New System.Threading.Mutex(False, "Jaltazo.Tool.SqlTool")
             ' WaitOne(0) returns at once; False means another process holds the named mutex.
-            If Not myProcess.WaitOne(0, False) Then
+            If Not myMutex.WaitOne(0, False) Then
                 'すでに起動していると判断する
                 HDialog.MessageOK("このプログラムは、既に起動しています。", "")
             Else
@@ -29,7 +27,7 @@ Module mdlMain
 
             ' Keeps the mutex alive until the main window closes, so the single-copy lock lasts
             ' while it runs.
-            GC.KeepAlive(myProcess)
+            GC.KeepAlive(myMutex)
 
         Catch ex As Exception
             ErrorDialog.MessageError(ex)

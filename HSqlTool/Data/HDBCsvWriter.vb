@@ -56,10 +56,10 @@ Public Class HDBCsvWriter
     ''' <summary> 
     ''' 全てのデータを書き込みます。 
     ''' </summary> 
-    ''' <param name="TableName">DataTableクラス</param>
+    ''' <param name="Table">DataTableクラス</param>
     ''' <returns> 処理件数 </returns>
     ''' <remarks>メイン</remarks>
-    Public Function WriteAll(ByRef TableName As DataTable, _
+    Public Function WriteAll(ByRef Table As DataTable, _
             Optional ByVal Columns() As String = Nothing) As Integer
 
         Try
@@ -74,11 +74,11 @@ Public Class HDBCsvWriter
                 strText = ""
 
                 ' Column names are joined by commas with no trailing comma.
-                For i As Integer = 0 To TableName.Columns.Count - 1
-                    If Not IsDBNull(TableName.Columns(i).ColumnName) Then
-                        strText += TableName.Columns(i).ColumnName
+                For i As Integer = 0 To Table.Columns.Count - 1
+                    If Not IsDBNull(Table.Columns(i).ColumnName) Then
+                        strText += Table.Columns(i).ColumnName
                     End If
-                    If i < TableName.Columns.Count - 1 Then
+                    If i < Table.Columns.Count - 1 Then
                         strText += ","
                     End If
 
@@ -89,21 +89,21 @@ Public Class HDBCsvWriter
             DoneRecord = 0
 
             'レコード数を取得 (the rows of the view, which are the ones written)
-            MaxRecord = TableName.DefaultView.Count
+            MaxRecord = Table.DefaultView.Count
 
             Me.ProgressValue = 0
 
             ' Rows are read through DefaultView, so the view's sort order applies.
-            For i As Integer = 0 To TableName.DefaultView.Count - 1
+            For i As Integer = 0 To Table.DefaultView.Count - 1
 
                 strText = ""
                 DoneRecord += 1
 
-                For j As Integer = 0 To TableName.Columns.Count - 1
+                For j As Integer = 0 To Table.Columns.Count - 1
 
-                    strText += ConvertObjectToString(TableName.DefaultView(i).Item(j))
+                    strText += ConvertObjectToString(Table.DefaultView(i).Item(j))
 
-                    If j < TableName.Columns.Count - 1 Then
+                    If j < Table.Columns.Count - 1 Then
                         strText += ","
                     End If
 
@@ -140,7 +140,7 @@ Public Class HDBCsvWriter
     ''' <remarks>補助</remarks> 
     Private Function ConvertObjectToString(ByVal obj As Object) As String
         Dim rtv As String
-        Dim Cast As Type
+        Dim ObjectType As Type
         Dim _decimal As Decimal
         Dim _double As Double
         Dim _int32 As Int32
@@ -152,9 +152,9 @@ Public Class HDBCsvWriter
 
             ' A DBNull is written as the configured null text, not as an empty field.
             If Not IsDBNull(obj) Then
-                Cast = obj.GetType
+                ObjectType = obj.GetType
 
-                Select Case Cast
+                Select Case ObjectType
                     Case Type.GetType("System.String")
                         rtv = CType(obj, String)
                         If TrimAll Then
@@ -211,7 +211,7 @@ Public Class HDBCsvWriter
     ''' ファイルをクローズします。 
     ''' </summary> 
     ''' <remarks>補助(デストラクタ)</remarks> 
-    Public Function Close()
+    Public Sub Close()
 
         Try
 
@@ -223,7 +223,7 @@ Public Class HDBCsvWriter
             Call Jaltazo.Forms.Dialog.HDialog.MessageError(ex)
         End Try
 
-    End Function
+    End Sub
 #End Region
 
 End Class

@@ -97,8 +97,8 @@ Public Class BrowseTests
         Dim offered As String = Nothing
         Using New DialogAnswerer(DialogResult.Cancel, Sub(f)
                                                          Dim dlg As HSqlTool.ExecSelectCommandDialog = CType(f, HSqlTool.ExecSelectCommandDialog)
-                                                         offered = dlg.txtInstanceName.Text
-                                                         dlg.txtInstanceName.Text = "SELECT id FROM [Customer] WHERE price > 5"
+                                                         offered = dlg.txtSelectCommand.Text
+                                                         dlg.txtSelectCommand.Text = "SELECT id FROM [Customer] WHERE price > 5"
                                                          dlg.btnOk.PerformClick()
                                                      End Sub)
             Choose(frm, db.Nodes(0).Nodes(0), frm.mnuTblSelectCmd)

@@ -121,7 +121,7 @@ Public Class ResultWindowTests
                                                           dlg.txtFilterValue.Text = value
                                                           dlg.btnOk.PerformClick()
                                                       End Sub)
-            window.mnuFilterSerch.PerformClick()
+            window.mnuFilterSearch.PerformClick()
         End Using
         Assert.Equal(filter, window.ds.Tables(0).DefaultView.RowFilter)
         Assert.Equal(rows, window.ds.Tables(0).DefaultView.Count)
