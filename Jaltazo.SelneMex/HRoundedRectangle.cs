@@ -13,7 +13,7 @@ namespace Jaltazo.SelneMex
 
 		public HRoundedRectangle()
 		{
-			Load += new System.EventHandler(HEllipse_Load);
+			Load += new System.EventHandler(HRoundedRectangle_Load);
 			Paint += new System.Windows.Forms.PaintEventHandler(HShape_Paint);
 			// Default radius of 50 gives each corner arc a 100 by 100 box.
 			_CornerRadius = 50;
@@ -32,7 +32,7 @@ namespace Jaltazo.SelneMex
 			}
 		}
 
-		private void HEllipse_Load(object sender, System.EventArgs e)
+		private void HRoundedRectangle_Load(object sender, System.EventArgs e)
 		{
 			OwnerDraw = true;
 		}

@@ -17,12 +17,12 @@ Public Class HApplication
         Try
 
             If System.IO.File.Exists(FileName) Then
-                Dim lvHAM As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(FileName)
-                Dim lvHDA As String = System.IO.Path.GetFileNameWithoutExtension(FileName) + "." + ClassName
-                Dim lvDInternal As Object = lvHAM.CreateInstance(lvHDA)
-                Dim lvType As Type = lvDInternal.GetType()
+                Dim lvAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(FileName)
+                Dim lvTypeName As String = System.IO.Path.GetFileNameWithoutExtension(FileName) + "." + ClassName
+                Dim lvInstance As Object = lvAssembly.CreateInstance(lvTypeName)
+                Dim lvType As Type = lvInstance.GetType()
                 Dim lvMethod As System.Reflection.MethodInfo = lvType.GetMethod(Command)
-                lvRet = lvMethod.Invoke(lvDInternal, Param)
+                lvRet = lvMethod.Invoke(lvInstance, Param)
 
             End If
 

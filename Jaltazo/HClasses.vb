@@ -95,7 +95,7 @@ Public Class HString
     Public Shared Function RemoveDoubleQuotation(ByVal Value As String) As String
         Dim ret As String = Value
         Try
-            ret = Value.Trim(CType("""", Char))
+            ret = Value.Trim(""""c)
         Catch ex As Exception
             ret = ""
         End Try
@@ -138,8 +138,6 @@ Public Class HSerialize
         Catch ex As Exception
             If st IsNot Nothing Then st.Close()
             Forms.Dialog.HDialog.MessageError(ex)
-        Finally
-
         End Try
 
     End Function

@@ -14,7 +14,7 @@ Imports System.ComponentModel
     ''' 0 is normal, 1 is pressed and 2 is hovering. OnPaint chooses the face, text offset and text
     ''' colour from these values.
     ''' </summary>
-    Private MouseStatus As Integer = 0
+    Private MouseStatus As Integer = MouseStatusType.Normal
 
 #End Region
 
@@ -129,7 +129,7 @@ Imports System.ComponentModel
         ' If ImageDown is Nothing, _Image becomes Nothing while pressed, so the drawn face is
         ' shown instead of an image.
         _Image = _ImageDown
-        MouseStatus = 1
+        MouseStatus = MouseStatusType.Down
         Me.Invalidate()
 
     End Sub
@@ -138,7 +138,7 @@ Imports System.ComponentModel
         ' Status returns to normal even if the pointer is still over the button. The hover look
         ' comes back only after leaving and entering again.
         _Image = _ImageDraw
-        MouseStatus = 0
+        MouseStatus = MouseStatusType.Normal
         Me.Invalidate()
 
     End Sub
@@ -146,14 +146,14 @@ Imports System.ComponentModel
 
         ' A Nothing ImageHover likewise switches to the drawn hover face.
         _Image = _ImageHover
-        MouseStatus = 2
+        MouseStatus = MouseStatusType.Hover
         Me.Invalidate()
 
     End Sub
     Private Sub Control_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
 
         _Image = _ImageDraw
-        MouseStatus = 0
+        MouseStatus = MouseStatusType.Normal
         Me.Invalidate()
 
 
@@ -172,7 +172,7 @@ Imports System.ComponentModel
 
             If Me.Enabled = True Then
 
-                If MouseStatus = 1 Then
+                If MouseStatus = MouseStatusType.Down Then
                     e.Graphics.FillRectangle(Brushes.White, 0, 0, Me.Width, Me.Height)
                     ' The image is drawn 2 pixels down and right on white so it looks sunken. Its
                     ' right and bottom 2 pixels fall outside the control.
@@ -190,11 +190,11 @@ Imports System.ComponentModel
 
             If Me.Enabled = True Then
 
-                If MouseStatus = 1 Then
+                If MouseStatus = MouseStatusType.Down Then
                     '押されていれば
                     DrawButton(e, MouseStatusType.Down)
 
-                ElseIf MouseStatus = 2 Then
+                ElseIf MouseStatus = MouseStatusType.Hover Then
                     '乗っていれば
                     DrawButton(e, MouseStatusType.Hover)
 
@@ -215,7 +215,7 @@ Imports System.ComponentModel
         pntPointer.Y = 2
 
         If Me.Enabled = True Then
-            If MouseStatus = 1 Then
+            If MouseStatus = MouseStatusType.Down Then
                 pntPointer.X = pntPointer.X + 2
                 pntPointer.Y = pntPointer.Y + 2
             End If
@@ -225,7 +225,7 @@ Imports System.ComponentModel
         Dim DrawStringForeColor As Color
         Dim DrawStringBackColor As Color
         If Me.Enabled = True Then
-            If MouseStatus = 2 Then
+            If MouseStatus = MouseStatusType.Hover Then
                 DrawStringForeColor = Me.HoverForeColor
             Else
                 DrawStringForeColor = Me.ForeColor

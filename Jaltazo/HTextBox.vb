@@ -122,19 +122,19 @@ Public Class HTextBox
         If Me.MaxByteLength = -1 Or Me.Multiline Then Exit Sub
 
         Dim g As Graphics = Me.CreateGraphics()
-        Dim sz0 As SizeF
-        Dim sz1 As SizeF
-        Dim s0 As String = ""
-        Dim s1 As String = "0"
+        Dim digitsSize As SizeF
+        Dim marginSize As SizeF
+        Dim digits As String = ""
+        Dim margin As String = "0"
 
         ' The width is MaxByteLength zeros plus one more zero as a margin. For example,
         ' MaxByteLength 8 measures "00000000" and "0", sets the width to their sum and keeps the
         ' height.
-        s0 = s0.PadLeft(Me.MaxByteLength, "0"c)
+        digits = digits.PadLeft(Me.MaxByteLength, "0"c)
 
-        sz0 = g.MeasureString(s0, Me.Font)
-        sz1 = g.MeasureString(s1, Me.Font)
-        Me.Size = New Size(CType((sz0.Width + sz1.Width), Integer), Me.Height)
+        digitsSize = g.MeasureString(digits, Me.Font)
+        marginSize = g.MeasureString(margin, Me.Font)
+        Me.Size = New Size(CType((digitsSize.Width + marginSize.Width), Integer), Me.Height)
         g.Dispose()
 
         Me.Invalidate()

@@ -55,7 +55,7 @@ Partial Public Class HTextBoxButtonMainSub
 
     Public Property PadLeftChar() As Char = "0"c
 
-    Private Sub _TextBox2_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox.TextBox2VisibleChanged
+    Private Sub TextBox2_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox.TextBox2VisibleChanged
         AutoResize()
     End Sub
 

@@ -13,7 +13,7 @@ Partial Public Class HFunctionKeyButton
     ''' 0 is Normal, 1 is Down and 2 is Hover, matching MouseStatusType. Disable is never stored
     ''' here; OnPaint derives it from the caption.
     ''' </summary>
-    Private MouseStatus As Integer = 0
+    Private MouseStatus As Integer = MouseStatusType.Normal
     Private Enum MouseStatusType
         Normal = 0
         Down
@@ -175,7 +175,7 @@ Partial Public Class HFunctionKeyButton
         ' so MouseUp and MouseLeave can restore it. If ImageDown is Nothing, the drawn button is
         ' used while the mouse is held.
         _Image = _ImageDown
-        MouseStatus = 1
+        MouseStatus = MouseStatusType.Down
         Me.Invalidate()
     End Sub
 
@@ -183,26 +183,26 @@ Partial Public Class HFunctionKeyButton
         _Image = _ImageDraw
         ' Releasing the button returns to the normal look even while the cursor is still over it.
         ' Hover comes back only on the next MouseEnter.
-        MouseStatus = 0
+        MouseStatus = MouseStatusType.Normal
         Me.Invalidate()
     End Sub
 
     Private Sub FunctionKeyButton_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseEnter
         _Image = _ImageHover
-        MouseStatus = 2
+        MouseStatus = MouseStatusType.Hover
         Me.Invalidate()
     End Sub
     Private Sub Control_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseLeave
         _Image = _ImageDraw
-        MouseStatus = 0
+        MouseStatus = MouseStatusType.Normal
         Me.Invalidate()
     End Sub
 
 #End Region
 
     Protected Overloads Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
-        Dim cf As Color
-        Dim co As Color
+        Dim shadowColor As Color
+        Dim textColor As Color
 
         Dim ts As String = ""
         ' The caption layer comes from TextType, not from the live Shift key. GetEnabled reads the
@@ -212,17 +212,17 @@ Partial Public Class HFunctionKeyButton
         Else
             ts = TextShift
         End If
-        Dim h As Boolean = True
+        Dim hasCaption As Boolean = True
         ' An unset or whitespace-only caption paints as disabled. The control's Enabled property
         ' is not consulted here.
         If Trim(ts) <> "" Then
-            h = True
+            hasCaption = True
         Else
-            h = False
+            hasCaption = False
         End If
         If _Image IsNot Nothing Then
-            If h Then
-                If MouseStatus = 1 Then
+            If hasCaption Then
+                If MouseStatus = MouseStatusType.Down Then
                     ' The pressed image is drawn 2px right and down over white, so a white strip
                     ' shows along the top and left edges. The right and bottom 2px of the image
                     ' fall outside the control.
@@ -236,10 +236,10 @@ Partial Public Class HFunctionKeyButton
                 e.Graphics.DrawImage(If(_ImageDisabled, _Image), 0, 0, Me.Width, Me.Height)
             End If
         Else
-            If h Then
-                If MouseStatus = 1 Then
+            If hasCaption Then
+                If MouseStatus = MouseStatusType.Down Then
                     DrawButton(e, MouseStatusType.Down)
-                ElseIf MouseStatus = 2 Then
+                ElseIf MouseStatus = MouseStatusType.Hover Then
                     DrawButton(e, MouseStatusType.Hover)
                 Else
                     DrawButton(e, MouseStatusType.Normal)
@@ -251,8 +251,8 @@ Partial Public Class HFunctionKeyButton
         End If
         Dim PointTitle As Point
         Dim PointShift As Point
-        Dim ssfz As SizeF = e.Graphics.MeasureString(Title, Me.Font)
-        Dim ssfs As SizeF = e.Graphics.MeasureString(ts, Me.Font)
+        Dim sizeTitle As SizeF = e.Graphics.MeasureString(Title, Me.Font)
+        Dim sizeText As SizeF = e.Graphics.MeasureString(ts, Me.Font)
         PointTitle = New Point
 
         PointShift = New Point
@@ -261,32 +261,32 @@ Partial Public Class HFunctionKeyButton
 
         ' The caption is placed 10px from the right edge and 2px from the bottom. With the default
         ' width 62 and a caption 20px wide, X = 62 - 20 - 10 = 32.
-        PointShift.X = Me.ClientRectangle.Width - ssfs.Width - 10
-        PointShift.Y = Me.ClientRectangle.Height - ssfs.Height - 2
-        If h Then
+        PointShift.X = Me.ClientRectangle.Width - sizeText.Width - 10
+        PointShift.Y = Me.ClientRectangle.Height - sizeText.Height - 2
+        If hasCaption Then
             ' The pressed offset applies only to an enabled button. It matches the 2px shift of
             ' the pressed image and bevel.
-            If MouseStatus = 1 Then
+            If MouseStatus = MouseStatusType.Down Then
                 PointTitle.X += 2
                 PointTitle.Y += 2
                 PointShift.X += 2
                 PointShift.Y += 2
             End If
         End If
-        If h Then
-            If MouseStatus = 2 Then
-                co = HoverForeColor
+        If hasCaption Then
+            If MouseStatus = MouseStatusType.Hover Then
+                textColor = HoverForeColor
             Else
-                co = ForeColor
+                textColor = ForeColor
             End If
-            cf = Color.Black
+            shadowColor = Color.Black
         Else
-            co = Color.DarkGray
-            cf = Color.Black
+            textColor = Color.DarkGray
+            shadowColor = Color.Black
         End If
         ' The black shadow is drawn first, 2px down and right, so the coloured text lands on top
         ' of it. Swapping the order would hide the text.
-        Using ShadowBrush As New SolidBrush(cf), TextBrush As New SolidBrush(co)
+        Using ShadowBrush As New SolidBrush(shadowColor), TextBrush As New SolidBrush(textColor)
             e.Graphics.DrawString(Title, Me.Font, ShadowBrush, PointTitle.X + 2, PointTitle.Y + 2)
             e.Graphics.DrawString(Title, Me.Font, TextBrush, PointTitle.X, PointTitle.Y)
             e.Graphics.DrawString(ts, Me.Font, ShadowBrush, PointShift.X + 2, PointShift.Y + 2)

@@ -43,8 +43,6 @@ Public Class HCsvReader
         Catch ex As Exception
             Forms.Dialog.HDialog.MessageError(ex)
 
-        Finally
-
         End Try
 
     End Sub
@@ -75,7 +73,6 @@ Public Class HCsvReader
                 ' file.
                 TempReader = New StreamReader(FileName)
                 Row = 0
-                Row = 0
                 _TempColumnNumber = -1
                 While Not TempReader.Peek() = -1
                     TempString = TempReader.ReadLine
@@ -103,8 +100,6 @@ Public Class HCsvReader
             Forms.Dialog.HDialog.MessageError(ex)
             ' On error, 0 is returned and RowNumber stays -1, so the next call counts again.
             Return 0
-        Finally
-
         End Try
 
         Return RowNumber
@@ -114,7 +109,7 @@ Public Class HCsvReader
 
 #Region "    ReadAll "
     Public Function ReadAll( _
-                ByRef TableName As DataTable, _
+                ByRef Table As DataTable, _
                 Optional ByVal Columns() As String = Nothing) _
                 As Integer
 
@@ -155,7 +150,7 @@ Public Class HCsvReader
                 TempStringArray = TempString.Split(New Char() {","c})
                 For Cnt = 0 To TempStringArray.GetUpperBound(0)
                     ColumnData = New DataColumn(TempStringArray(Cnt))
-                    TableName.Columns.Add(ColumnData)
+                    Table.Columns.Add(ColumnData)
                 Next
                 ColumnNumber = TempStringArray.GetUpperBound(0) + 1
             Else
@@ -164,12 +159,12 @@ Public Class HCsvReader
                     For Cnt = 0 To ColumnNumber - 1
                         Dim TempI As Integer = Cnt + 1
                         ColumnData = New DataColumn(TempI.ToString)
-                        TableName.Columns.Add(ColumnData)
+                        Table.Columns.Add(ColumnData)
                     Next
                 Else
                     For Cnt = 0 To Columns.GetUpperBound(0)
                         ColumnData = New DataColumn(Columns(Cnt))
-                        TableName.Columns.Add(ColumnData)
+                        Table.Columns.Add(ColumnData)
                     Next
                     ColumnNumber = Columns.GetUpperBound(0) + 1
                 End If
@@ -209,7 +204,7 @@ Public Class HCsvReader
                             Exit For
                         End If
                     Next
-                    TableName.Rows.Add(TempStringArray)
+                    Table.Rows.Add(TempStringArray)
 
                     Dim TempInteger As Integer
 
@@ -230,8 +225,6 @@ Public Class HCsvReader
 
         Catch ex As Exception
             Forms.Dialog.HDialog.MessageError(ex)
-
-        Finally
 
         End Try
 

@@ -30,8 +30,6 @@ Public Class HCsvWriter
 
         Catch ex As Exception
             Forms.Dialog.HDialog.MessageError(ex)
-        Finally
-
         End Try
 
     End Sub
@@ -39,7 +37,7 @@ Public Class HCsvWriter
 
 #Region "    Write "
     Public Function WriteAll( _
-                ByRef TableName As DataTable, _
+                ByRef Table As DataTable, _
                 Optional ByVal Columns() As String = Nothing) _
                 As Integer
 
@@ -55,55 +53,55 @@ Public Class HCsvWriter
             If Header = True Then
                 Line = ""
                 Dim i As Integer
-                For i = 0 To TableName.Columns.Count - 1
-                    If IsDBNull(TableName.Columns(i).ColumnName) = False Then
-                        Line = Line & TableName.Columns(i).ColumnName
+                For i = 0 To Table.Columns.Count - 1
+                    If IsDBNull(Table.Columns(i).ColumnName) = False Then
+                        Line = Line & Table.Columns(i).ColumnName
                     End If
-                    If i < TableName.Columns.Count - 1 Then
+                    If i < Table.Columns.Count - 1 Then
                         Line = Line & ","
                     End If
                 Next
                 Writer.WriteLine(Line)
             End If
             Row = 0
-            TotalRow = TableName.Rows.Count
+            TotalRow = Table.Rows.Count
             ProgressValue = 0
             Dim r As Integer
-            For r = 0 To TableName.Rows.Count - 1
+            For r = 0 To Table.Rows.Count - 1
                 TempLine = ""
                 Row = Row + 1
                 Dim c As Integer
-                For c = 0 To TableName.Columns.Count - 1
+                For c = 0 To Table.Columns.Count - 1
                     ' A null cell writes nothing, but the comma below is still added, so later
                     ' values keep their column positions.
-                    If (IsDBNull(TableName.Rows(r)(c))) Then
+                    If (IsDBNull(Table.Rows(r)(c))) Then
                         GoTo NextColumn
                     End If
-                    DataType = TableName.Rows(r)(c).GetType
+                    DataType = Table.Rows(r)(c).GetType
 
                     ' With TrimAll, a Guid is converted through its own ToString and every other
                     ' value is trimmed of spaces.
                     If TrimAll Then
                         If DataType Is System.Type.GetType("System.Guid") Then
                             TempLine = TempLine & _
-                             CType(TableName.Rows(r)(c), Guid).ToString
+                             CType(Table.Rows(r)(c), Guid).ToString
 
                         Else
                             TempLine = TempLine & _
-                            Trim(CStr(TableName.Rows(r)(c)))
+                            Trim(CStr(Table.Rows(r)(c)))
                         End If
 
                     Else
                         If DataType Is System.Type.GetType("System.Guid") Then
-                            TempLine = TempLine & CType(TableName.Rows(r)(c), Guid).ToString
+                            TempLine = TempLine & CType(Table.Rows(r)(c), Guid).ToString
                         Else
-                            TempLine = TempLine & CStr(TableName.Rows(r)(c))
+                            TempLine = TempLine & CStr(Table.Rows(r)(c))
                         End If
 
                     End If
 
 NextColumn:
-                    If c < TableName.Columns.Count - 1 Then
+                    If c < Table.Columns.Count - 1 Then
                         TempLine = TempLine & ","
                     End If
 
@@ -125,8 +123,6 @@ NextColumn:
 
         Catch ex As Exception
             Forms.Dialog.HDialog.MessageError(ex)
-
-        Finally
 
         End Try
 

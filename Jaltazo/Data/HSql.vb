@@ -96,7 +96,6 @@ Public Class HSql
     End Function
 
     Public Shared Function CreateConnectionString(ByVal param As Jaltazo.Parameter.HDatabase) As String
-        Dim connstr As String
         ' LoginMode 1 uses Windows authentication. Any other value sends UserID and Password as a
         ' SQL Server login. The builder quotes each value, so a ";" in a value stays part of it.
         Dim builder As SqlClient.SqlConnectionStringBuilder
@@ -109,8 +108,7 @@ Public Class HSql
         End If
         builder.DataSource = param.InstanceName
         builder.InitialCatalog = param.DatabaseName
-        connstr = builder.ConnectionString
-        CreateConnectionString = connstr
+        CreateConnectionString = builder.ConnectionString
     End Function
 
     ''' <summary>
@@ -118,10 +116,10 @@ Public Class HSql
     ''' </summary>
     Public Shared Function CreateDatabase(ByVal cn As SqlClient.SqlConnection, ByVal databasename As String) As Boolean
         Try
-            Dim cmdd As New SqlClient.SqlCommand()
-            cmdd.CommandText = "CREATE DATABASE " & QuoteName(databasename)
-            cmdd.Connection = cn
-            cmdd.ExecuteNonQuery()
+            Dim cmd As New SqlClient.SqlCommand()
+            cmd.CommandText = "CREATE DATABASE " & QuoteName(databasename)
+            cmd.Connection = cn
+            cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             HDialog.MessageError(ex)
@@ -131,12 +129,12 @@ Public Class HSql
 
     Public Shared Function DeleteDatabase(ByVal cn As SqlClient.SqlConnection, ByVal databasename As String) As Boolean
         Try
-            Dim cmdd As New SqlClient.SqlCommand()
+            Dim cmd As New SqlClient.SqlCommand()
             ' SQL Server refuses to drop a database that is in use, including the one cn is
             ' connected to.
-            cmdd.CommandText = "DROP DATABASE " & QuoteName(databasename)
-            cmdd.Connection = cn
-            cmdd.ExecuteNonQuery()
+            cmd.CommandText = "DROP DATABASE " & QuoteName(databasename)
+            cmd.Connection = cn
+            cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             HDialog.MessageError(ex)
@@ -169,8 +167,8 @@ Public Class HSql
             End If
         End If
         Try
-            Dim cmdd As String = "CREATE VIEW " & QuoteName(viewname) & " AS " & command
-            Return ExecuteCommand(cmdd, cn)
+            Dim sql As String = "CREATE VIEW " & QuoteName(viewname) & " AS " & command
+            Return ExecuteCommand(sql, cn)
         Catch ex As Exception
             If errmsg Then
                 HDialog.MessageError(ex)
@@ -185,10 +183,10 @@ Public Class HSql
         Try
             ' A missing table counts as success, so the call can be repeated.
             If Not ExistTable(cn, tablename) Then Return True
-            Dim cmdd As New SqlClient.SqlCommand()
-            cmdd.CommandText = "DROP TABLE " & QuoteName(tablename)
-            cmdd.Connection = cn
-            cmdd.ExecuteNonQuery()
+            Dim cmd As New SqlClient.SqlCommand()
+            cmd.CommandText = "DROP TABLE " & QuoteName(tablename)
+            cmd.Connection = cn
+            cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             HDialog.MessageError(ex)
@@ -200,10 +198,10 @@ Public Class HSql
         Try
             If Not ExistView(cn, viewname) Then Return True
 
-            Dim cmdd As New SqlClient.SqlCommand()
-            cmdd.CommandText = "DROP VIEW " & QuoteName(viewname)
-            cmdd.Connection = cn
-            cmdd.ExecuteNonQuery()
+            Dim cmd As New SqlClient.SqlCommand()
+            cmd.CommandText = "DROP VIEW " & QuoteName(viewname)
+            cmd.Connection = cn
+            cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             HDialog.MessageError(ex)
@@ -222,9 +220,9 @@ Public Class HSql
 
         ' The trimmed name is passed as a parameter and matched by the server against every
         ' database. A query failure goes to the caller.
-        Dim cmdd As New SqlClient.SqlDataAdapter("SELECT name FROM sysdatabases WHERE name = @dbname", cn)
-        cmdd.SelectCommand.Parameters.AddWithValue("@dbname", Trim(dbname))
-        cmdd.Fill(ds, "sysdatabases")
+        Dim adapter As New SqlClient.SqlDataAdapter("SELECT name FROM sysdatabases WHERE name = @dbname", cn)
+        adapter.SelectCommand.Parameters.AddWithValue("@dbname", Trim(dbname))
+        adapter.Fill(ds, "sysdatabases")
         If ds.Tables("sysdatabases").Rows.Count > 0 Then
             flag = True
         End If
@@ -238,8 +236,8 @@ Public Class HSql
         ' Every user table name is fetched and compared in code after trimming both sides, with
         ' case ignored as the server does, so a table of that name in any schema matches. A query
         ' failure goes to the caller.
-        Dim cmdd As New SqlClient.SqlDataAdapter("SELECT * FROM sysobjects WHERE type = 'U'", cn)
-        cmdd.Fill(ds, "sysobjects")
+        Dim adapter As New SqlClient.SqlDataAdapter("SELECT * FROM sysobjects WHERE type = 'U'", cn)
+        adapter.Fill(ds, "sysobjects")
         If ds.Tables("sysobjects").Rows.Count > 0 Then
             For i As Integer = 0 To ds.Tables("sysobjects").Rows.Count - 1
                 If String.Equals(Trim(ds.Tables("sysobjects").Rows(i).Item("name")), Trim(tablename), StringComparison.OrdinalIgnoreCase) Then
@@ -256,8 +254,8 @@ Public Class HSql
         Dim ds As New DataSet
 
         ' Same as ExistTable, but for views (type 'V').
-        Dim cmdd As New SqlClient.SqlDataAdapter("SELECT * FROM sysobjects WHERE type = 'V'", cn)
-        cmdd.Fill(ds, "sysobjects")
+        Dim adapter As New SqlClient.SqlDataAdapter("SELECT * FROM sysobjects WHERE type = 'V'", cn)
+        adapter.Fill(ds, "sysobjects")
         If ds.Tables("sysobjects").Rows.Count > 0 Then
             For i As Integer = 0 To ds.Tables("sysobjects").Rows.Count - 1
                 If String.Equals(Trim(ds.Tables("sysobjects").Rows(i).Item("name")), Trim(viewname), StringComparison.OrdinalIgnoreCase) Then
@@ -271,8 +269,8 @@ Public Class HSql
 
     Public Shared Function ReadTable(ByVal cn As SqlClient.SqlConnection, ByVal tablename As String, ByRef ds As DataSet) As Boolean
         Try
-            Dim cmdd As New SqlClient.SqlDataAdapter("SELECT * FROM " & tablename, cn)
-            cmdd.Fill(ds, tablename)
+            Dim adapter As New SqlClient.SqlDataAdapter("SELECT * FROM " & tablename, cn)
+            adapter.Fill(ds, tablename)
             Return True
         Catch ex As Exception
             HDialog.MessageError(ex)
@@ -288,8 +286,8 @@ Public Class HSql
     '********************************************************
     Public Shared Function ExecuteCommand(ByVal cmd As String, ByVal cn As SqlClient.SqlConnection) As Boolean
         Try
-            Dim cmdd As New SqlClient.SqlCommand(cmd, cn)
-            cmdd.ExecuteNonQuery()
+            Dim sqlCommand As New SqlClient.SqlCommand(cmd, cn)
+            sqlCommand.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             HDialog.MessageError(ex)

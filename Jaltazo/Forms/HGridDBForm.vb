@@ -4,7 +4,6 @@ Imports System.Data
 Imports System.Data.SqlClient
 Imports System.ComponentModel
 Imports System.Windows.Forms
-Imports Jaltazo.Config
 Imports Jaltazo.Forms.Dialog
 Imports Jaltazo.Parameter
 

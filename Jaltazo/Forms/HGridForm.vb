@@ -4,7 +4,6 @@ Imports System
 Imports System.Drawing
 Imports System.ComponentModel
 Imports System.Windows.Forms
-Imports Jaltazo.Config
 Imports Jaltazo.Forms.Dialog
 
 Namespace Forms

@@ -116,7 +116,6 @@ Partial Public Class HSetDatabase
 
         Catch ex As Exception
             Forms.Dialog.HDialog.MessageError(ex)
-        Finally
         End Try
     End Sub
 

@@ -5,7 +5,7 @@ Public Class HOptionDialog
     Public Event SaveSetting(ByVal sender As Object, ByVal e As EventArgs)
     Public Event LoadSetting(ByVal sender As Object, ByVal e As EventArgs)
     Public Event OkButtonClick(ByVal sender As Object, ByVal e As HDialogEventArgs)
-    Public Event CacelButtonClick(ByVal sender As Object, ByVal e As HDialogEventArgs)
+    Public Event CancelButtonClick(ByVal sender As Object, ByVal e As HDialogEventArgs)
     Public Sub New()
         '初期設定を読み込む
         InitializeComponent()
@@ -54,7 +54,7 @@ Public Class HOptionDialog
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Dim ex As New HDialogEventArgs
         ' The Cancel flag is not read here, so the dialog always closes with Cancel.
-        RaiseEvent CacelButtonClick(sender, ex)
+        RaiseEvent CancelButtonClick(sender, ex)
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
