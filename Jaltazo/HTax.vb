@@ -42,7 +42,7 @@ Public Class HTax
             Return _TaxCalcType
         End Get
         Set(ByVal Value As TaxCalcTypes)
-            If Value >= 0 And Value <= 2 Then _TaxCalcType = Value
+            If Value >= TaxCalcTypes.Round And Value <= TaxCalcTypes.RoundDown Then _TaxCalcType = Value
         End Set
     End Property
 
@@ -55,7 +55,7 @@ Public Class HTax
             Return _TaxCalcUnit
         End Get
         Set(ByVal Value As TaxCalcUnits)
-            If Value >= 0 And Value <= 1 Then _TaxCalcUnit = Value
+            If Value >= TaxCalcUnits.All And Value <= TaxCalcUnits.RowEach Then _TaxCalcUnit = Value
         End Set
     End Property
 

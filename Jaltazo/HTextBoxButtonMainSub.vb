@@ -59,7 +59,7 @@ Partial Public Class HTextBoxButtonMainSub
         AutoResize()
     End Sub
 
-    Private Sub HTextBoxButton_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub HTextBoxButtonMainSub_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         AutoResize()
     End Sub
 

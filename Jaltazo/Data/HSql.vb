@@ -16,7 +16,7 @@ Public Class HXlsReader
     ''' </summary>
     Public Sub New(ByVal FileName As String, Optional ByVal Header As Boolean = True)
         Try
-            HSerialize.Deserialize(ParamExcel, "HExcel.xml")
+            HSerialize.Deserialize(ParamExcel, Parameter.HExcel.XML_FILENAME)
             XlsFileName = FileName
 
             Dim constr As String
@@ -68,7 +68,7 @@ Public Class HXlsReader
     Public Function Close()
         Try
             cn.Close()
-            Call HSerialize.Serialize(ParamExcel, "HExcel.xml")
+            Call HSerialize.Serialize(ParamExcel, Parameter.HExcel.XML_FILENAME)
         Catch ex As Exception
             HDialog.MessageError(ex)
         End Try

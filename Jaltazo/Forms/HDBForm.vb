@@ -2,7 +2,7 @@ Namespace Forms
     Public Class HDBForm
         Public Connection As New System.Data.SqlClient.SqlConnection
         Public Param As New Jaltazo.Parameter.HDatabase
-        Public XmlFileName As String = "HDatabase.xml"
+        Public XmlFileName As String = Parameter.HDatabase.XML_FILENAME
 
         Public Event AfterLoad()
 

@@ -26,7 +26,7 @@ Public Class HGridDBForm
 
   'データベース設定
   Public Param As New HDatabase()
-  Public XmlFileName As String = "HDatabase.xml"
+  Public XmlFileName As String = Parameter.HDatabase.XML_FILENAME
 
   ''' <summary>データベース接続</summary>
   Public Function OpenDB() As Boolean
