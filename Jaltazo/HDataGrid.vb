@@ -34,8 +34,8 @@ Public Class HDataGrid
     ''' Key-down messages arrive as WM_KEYDOWN (0x100) or WM_SYSKEYDOWN (0x104). F10 and Alt
     ''' combinations come as the latter, so both must be handled.
     ''' </summary>
-    Private Const WM_KEYDOWN As Integer = &H100   'WM_SYSKEYDOWN = &H104 
-    Private Const WM_KEYDOWN_2 As Integer = &H104
+    Private Const WM_KEYDOWN As Integer = &H100
+    Private Const WM_SYSKEYDOWN As Integer = &H104
     Public Event KeyDownEvent(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
     Enum TabDirections
@@ -71,7 +71,7 @@ Public Class HDataGrid
 
         ' Only key-down messages are filtered. Every other message goes straight to the base
         ' class.
-        If Msg.Msg = WM_KEYDOWN Or Msg.Msg = WM_KEYDOWN_2 Then
+        If Msg.Msg = WM_KEYDOWN Or Msg.Msg = WM_SYSKEYDOWN Then
             'Bug : keydown event in datagrid dipanggil 2 x 
             'Processing Key(s) The tab key should move the next cell in textbox logically. 
             'Maybe We need this function to function properly under this situation.
@@ -163,9 +163,7 @@ Public Class HDataGrid
                     Else
                         CntStopTwice = 0
                     End If
-                Else
                 End If
-            Else
             End If
 
             NewCol = StartCol + 1
