@@ -263,7 +263,7 @@ Public Class DisplayTableForm
         End Try
     End Sub
 
-    Private Sub mnuFilterSerch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFilterSearch.Click
+    Private Sub mnuFilterSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFilterSearch.Click
         Dim flt As FilterValueDialog
         Dim Ret As Boolean
         Dim Column As Integer

@@ -112,6 +112,8 @@ Public Class FilterValueDialog
             ' Re-enabled on every rebuild. Only the null checks disable it, since they take no
             ' value.
             Me.txtFilterValue.Enabled = True
+            ' Inside quotes each quote of the value is doubled.
+            Dim quotedValue As String = Replace(Me.txtFilterValue.Text, "'", "''")
             Select Case Me.cboOperator.Text
                 Case "と等しい"
                     ' Numeric columns get the value unquoted and all other types get it in single
@@ -120,37 +122,37 @@ Public Class FilterValueDialog
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " = " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " = '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " = '" & quotedValue & "'"
                     End If
                 Case "と等しくない"
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " <> " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " <> '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " <> '" & quotedValue & "'"
                     End If
                 Case "より大きい"
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " > " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " > '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " > '" & quotedValue & "'"
                     End If
                 Case "以上"
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " >= " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " >= '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " >= '" & quotedValue & "'"
                     End If
                 Case "より小さい"
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " < " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " < '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " < '" & quotedValue & "'"
                     End If
                 Case "以下"
                     If Me.ColumnDataType = ColumnDataTypes.TypeValue Then
                         Me.txtFilterString.Text = Me.ColumnName & " <= " & Me.txtFilterValue.Text
                     Else
-                        Me.txtFilterString.Text = Me.ColumnName & " <= '" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " <= '" & quotedValue & "'"
                     End If
                 Case "で始まる"
                     ' Only string columns offer this operator, so for other types the filter text
@@ -158,27 +160,27 @@ Public Class FilterValueDialog
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
                         ' The * is the wildcard. For example, a value of "ab" gives "Name LIKE
                         ' 'ab*'".
-                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '" & Replace(Me.txtFilterValue.Text, "'", "''") & "*'"
+                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '" & quotedValue & "*'"
                     End If
                 Case "で始まらない"
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
-                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '" & Replace(Me.txtFilterValue.Text, "'", "''") & "*'"
+                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '" & quotedValue & "*'"
                     End If
                 Case "で終わる"
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
-                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '*" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '*" & quotedValue & "'"
                     End If
                 Case "で終わらない"
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
-                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '*" & Replace(Me.txtFilterValue.Text, "'", "''") & "'"
+                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '*" & quotedValue & "'"
                     End If
                 Case "を含む"
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
-                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '*" & Replace(Me.txtFilterValue.Text, "'", "''") & "*'"
+                        Me.txtFilterString.Text = Me.ColumnName & " LIKE '*" & quotedValue & "*'"
                     End If
                 Case "を含まない"
                     If Me.ColumnDataType = ColumnDataTypes.TypeString Then
-                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '*" & Replace(Me.txtFilterValue.Text, "'", "''") & "*'"
+                        Me.txtFilterString.Text = Me.ColumnName & " NOT LIKE '*" & quotedValue & "*'"
                     End If
                 Case "NULL"
                     Me.txtFilterString.Text = Me.ColumnName & " IS NULL"
